@@ -38,8 +38,8 @@ Partial Module Module4
     Function SONOTACH2(ByVal A As String) As String
         Dim Ju1() As String = {"", "木－亥卯未", "水－申子辰", _
             "金－巳酉丑", "火－寅午戌"}
-        Dim Ju2() As String = {"", "申 子 辰　三合会局", "巳 酉 丑　三合会局", _
-                               "寅 午 戌　三合会局", "亥 卯 未　三合会局"}
+        Dim Ju2() As String = {"", "亥 卯 未　三合会局", "申 子 辰　三合会局", _
+                               "巳 酉 丑　三合会局", "寅 午 戌　三合会局"}
         SONOTACH2 = ""
         ' As above, later matches overwrite earlier ones.
         For I = 1 To 4
