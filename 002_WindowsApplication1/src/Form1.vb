@@ -32,6 +32,70 @@ Partial Public Class Form1
         InitializeComponent()
     End Sub
 
+    ' The notice that Load puts up while it checks the USB key.
+    Dim Notice As Form23
+
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Notice = New Form23
+        Notice.Label1.Text = "USBキーを確認しています"
+        Notice.Show()
+        Notice.Refresh()
+        If Not Usb_ari() Then
+            Notice.Close()
+            MessageBox.Show("ライセンスのUSBキーが見つかりません。終了します。", Text)
+            Close()
+        End If
+    End Sub
+
+    Private Sub Form1_Activated(sender As Object, e As EventArgs) Handles Me.Activated
+        ' The notice goes once the main window is in front.
+        If Notice IsNot Nothing Then Notice.Close()
+        Notice = Nothing
+    End Sub
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        TextBox5.Text = Kantei()
+    End Sub
+
+    ' Sets the chart entered and returns what the engine reads from it.
+    Private Function Kantei() As String
+        Dim d As Integer = KanshiNo(TextBox1.Text)
+        Dim m As Integer = KanshiNo(TextBox2.Text)
+        Dim y As Integer = KanshiNo(TextBox3.Text)
+        Dim n As Integer = KanshiNo(TextBox4.Text)
+        Dim i As Integer
+        If d = 0 Or m = 0 Or y = 0 Or n = 0 Then Return "干支は「甲子」のように二文字で入れてください。"
+        Meishiki(d, m, y, ComboBox1.Text = "女", NumericUpDown1.Value, NumericUpDown2.Value, n)
+
+        Kantei = "十大主星　頭 " & a10x(J(5)) & "星　右手 " & a10x(J(2)) & "星　胸 " & a10x(J(1)) & "星　左手 " & _
+                 a10x(J(3)) & "星　腹 " & a10x(J(4)) & "星" & vbCrLf & _
+                 "十二大従星　初年 " & a12x(J(6)) & "星　中年 " & a12x(J(7)) & "星　晩年 " & a12x(J(8)) & "星" & vbCrLf & _
+                 "天中殺　" & k12x(Kubou(0)) & k12x(Kubou(1)) & "（日）　" & k12x(Kubou(2)) & k12x(Kubou(3)) & "（年）" & vbCrLf
+
+        Yakusoku()
+        Kantei = Kantei & "【宿命】" & vbCrLf
+        For i = 1 To InsenYakusoku_kaz
+            Kantei = Kantei & InsenYakusokuz(i) & vbCrLf
+        Next
+        Kantei = Kantei & "【格局】" & vbCrLf
+        For i = 1 To Kaku_Kyoku_kaz
+            Kantei = Kantei & Kaku_Kyokuz(i) & vbCrLf
+        Next
+        Yakusokuj()
+        Kantei = Kantei & "【大運・年運】" & vbCrLf
+        For i = 1 To Yakusoku_Count
+            Kantei = Kantei & Ptm(i) & vbCrLf
+        Next
+        Yakusokuj2()
+        Kantei = Kantei & "【年運】" & vbCrLf
+        For i = 1 To Yakusoku_Count
+            Kantei = Kantei & Ptm(i) & vbCrLf
+        Next
+        For i = 0 To 8
+            Kantei = Kantei & vbCrLf & JinTai(i, 1) & vbCrLf
+        Next
+    End Function
+
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
