@@ -103,7 +103,7 @@ Partial Module Module4
 
     ''' <summary>
     ''' Two elements at once, the ones hm and he step back from the day's: LifeOK_hm counts the stems
-    ''' when both elements stand among them and the month and year stems hold no third, else 0;
+    ''' when the month and year stems carry the two, not one of them alone, and no third, else 0;
     ''' GakeM counts the branches of the first while the others carry the second.
     ''' </summary>
     Public Sub CHEC3(ByRef LifeOK_hm As Integer, ByRef GakeM As Integer, ByVal hm As Integer, ByVal he As Integer, ByVal Seiri_type As Integer)
