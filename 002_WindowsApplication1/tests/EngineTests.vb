@@ -41,10 +41,19 @@ Public Class EngineTests
         Meishiki(11, 5, 26, False, 15, 0, 35)
         Yakusoku()
         Assert.Contains("従財格【破格】（干5・支3） Ａ+", Formations())
-        ' A month stem of 甲 breaks the stems' test.
+        ' A month stem of 丙 (火) fails the stems' test.
         Meishiki(11, 53, 56, False, 15, 0, 35)
         Yakusoku()
         Assert.DoesNotContain(Formations(), Function(k) k.StartsWith("従財格"))
+        ' 己卯 in the year: 卯 is 木, but its 支合 with 戌 makes 土, so it counts.
+        Meishiki(11, 5, 16, False, 15, 0, 35)
+        Yakusoku()
+        Assert.Contains("従財格【破格】（干4・支3） Ａ+", Formations())
+        ' 己巳 in the year: 巳 is 火, which 従財格 lets in nowhere and 従生財格 lets in.
+        Meishiki(11, 5, 6, False, 15, 0, 35)
+        Yakusoku()
+        Assert.DoesNotContain(Formations(), Function(k) k.StartsWith("従財格"))
+        Assert.Contains("従生財格（干4・支2） Ａ++", Formations())
     End Sub
 
     <Fact> Public Sub Yakusoku_SplitsPatternsFromRankedFormations()
