@@ -73,26 +73,22 @@ Partial Public Class Form1
                  "天中殺　" & k12x(Kubou(0)) & k12x(Kubou(1)) & "（日）　" & k12x(Kubou(2)) & k12x(Kubou(3)) & "（年）" & vbCrLf
 
         Yakusoku()
-        Kantei = Kantei & "【宿命】" & vbCrLf
-        For i = 1 To InsenYakusoku_kaz
-            Kantei = Kantei & InsenYakusokuz(i) & vbCrLf
-        Next
-        Kantei = Kantei & "【格局】" & vbCrLf
-        For i = 1 To Kaku_Kyoku_kaz
-            Kantei = Kantei & Kaku_Kyokuz(i) & vbCrLf
-        Next
+        Kantei = Kantei & Lines("【宿命】", InsenYakusokuz, InsenYakusoku_kaz) & Lines("【格局】", Kaku_Kyokuz, Kaku_Kyoku_kaz)
         Yakusokuj()
-        Kantei = Kantei & "【大運・年運】" & vbCrLf
-        For i = 1 To Yakusoku_Count
-            Kantei = Kantei & Ptm(i) & vbCrLf
-        Next
+        Kantei = Kantei & Lines("【大運・年運】", Ptm, Yakusoku_Count)
         Yakusokuj2()
-        Kantei = Kantei & "【年運】" & vbCrLf
-        For i = 1 To Yakusoku_Count
-            Kantei = Kantei & Ptm(i) & vbCrLf
-        Next
+        Kantei = Kantei & Lines("【年運】", Ptm, Yakusoku_Count)
         For i = 0 To 8
             Kantei = Kantei & vbCrLf & JinTai(i, 1) & vbCrLf
+        Next
+    End Function
+
+    ' A heading, then the first count texts of a result list (from 1), a line each.
+    Private Shared Function Lines(ByVal title As String, ByVal texts() As String, ByVal count As Integer) As String
+        Dim i As Integer
+        Lines = title & vbCrLf
+        For i = 1 To count
+            Lines = Lines & texts(i) & vbCrLf
         Next
     End Function
 
