@@ -2124,15 +2124,15 @@ Partial Module Module4
         If r1 = u1 And u1 = v1 Then
             Select Case GogKan(r1)
                 Case 1
-                    If InStr(NK$, "3") = 0 And InStr(NK$, "4") = 0 Then Plus(113, "準鳳蘭局")
+                    If InStr(NK$, "3") = 0 And InStr(NK$, "4") = 0 Then Plus(701, "準鳳蘭局")
                 Case 2
-                    If InStr(NK$, "4") = 0 And InStr(NK$, "5") = 0 Then Plus(113, "準鳳蘭局")
+                    If InStr(NK$, "4") = 0 And InStr(NK$, "5") = 0 Then Plus(701, "準鳳蘭局")
                 Case 3
-                    If InStr(NK$, "3") = 0 And InStr(NK$, "1") = 0 Then Plus(113, "準鳳蘭局")
+                    If InStr(NK$, "5") = 0 And InStr(NK$, "1") = 0 Then Plus(701, "準鳳蘭局")
                 Case 4
-                    If InStr(NK$, "3") = 0 And InStr(NK$, "2") = 0 Then Plus(113, "準鳳蘭局")
+                    If InStr(NK$, "1") = 0 And InStr(NK$, "2") = 0 Then Plus(701, "準鳳蘭局")
                 Case 5
-                    If InStr(NK$, "3") = 0 And InStr(NK$, "3") = 0 Then Plus(113, "準鳳蘭局")
+                    If InStr(NK$, "2") = 0 And InStr(NK$, "3") = 0 Then Plus(701, "準鳳蘭局")
             End Select
         ElseIf r1 = s1 And s1 = t1 Then
             Plus(701, "準鳳蘭局")

@@ -65,6 +65,21 @@ Public Class EngineTests
         Assert.Equal({"水性地支一気格（干0・支3） Ｃ", "乱命局 Ｄ", "破財局 Ｄ", "法官局 Ｂ"}, Formations())
     End Sub
 
+    ' 準鳳蘭局: one star in the centre, the south and the north, and to the east and the west neither
+    ' the group it rules nor the one that rules it; a formation, ranked.
+    <Fact> Public Sub Yakusoku_JunHouranKeepsOutTheGroupsAtOddsWithTheCentre()
+        ' 甲戌 戊辰 戊午: 禄存 three times, 調舒 and 禄存 across.
+        Meishiki(11, 5, 55, False, 20, 0, 1)
+        Yakusoku()
+        Assert.Contains("準鳳蘭局 Ｂ", Formations())
+        ' 甲子 壬申 壬寅: 龍高 rules 鳳閣 to the east; 甲子 辛丑 辛未: 牽牛 rules 石門 to the east.
+        For Each c In {({1, 9, 39}), ({1, 38, 8})}
+            Meishiki(c(0), c(1), c(2), False, 11, 0, 1)
+            Yakusoku()
+            Assert.DoesNotContain("準鳳蘭局", Ptm.Skip(1).Take(Yakusoku_Count))
+        Next
+    End Sub
+
     <Fact> Public Sub Keys_NameTheirFormations()
         Assert.Equal("外次元　玉堂・貫索・調舒", GAIJIGEN("内次元　玉堂・貫索・調舒"))
         Assert.Equal("外次元　車騎・玉堂・貫索", GAIJIGEN("内次元　車騎・玉堂・貫索"))
