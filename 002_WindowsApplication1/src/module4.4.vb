@@ -761,12 +761,13 @@ NEXT_a63:
                 Call Plus_d(646, "□虎午奔巳格")
             End If
         End If
-        ' ReDim to 11 gives indices 0 to 11. tl2 adds the ten-year branch and tr2 the yearly
-        ' branch to the chart, as 0 or 1 flags.
+        ' ReDim to 11 gives indices 0 to 11. tl2 adds the ten-year branch, when a decade is read,
+        ' and tr2 the yearly branch to the chart, as 0 or 1 flags.
         ReDim tl2(11), tr2(11)
         tl2(kp(1)) = 1 : tl2(kp(2)) = 1 : tl2(kp(3)) = 1
         tr2(kp(1)) = 1 : tr2(kp(2)) = 1 : tr2(kp(3)) = 1
-        tl2(DaiSi) = 1 : tr2(Pa) = 1
+        If Datacheck > 0 Then tl2(DaiSi) = 1
+        tr2(Pa) = 1
         '四生格
         If tl2(0) = 1 And tl2(3) = 1 And tl2(6) = 1 And tl2(9) = 1 And Datacheck > 0 Then
             Call Plus_d(655, "■四生格")
@@ -811,6 +812,8 @@ NEXT_a63:
             End If
         End If
         '雑気財官印格
+        JYO_Sw = -1
+        If mGETSI(kp(1), kp(2), kp(3)) = 0 Or Kubou(0) = kp(2) Or Kubou(1) = kp(2) Then JYO_Sw = 0
         If GogSi(kp(2)) = 3 And JYO_Sw Then
             Chk2 = 0
             Chk1 = 0
