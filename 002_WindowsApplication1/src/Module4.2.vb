@@ -1933,7 +1933,7 @@ Partial Module Module4
         HE2(kp(2)) = 1
         HE2(kp(3)) = 1
 
-        HM2(lb_qd) = 1
+        If wx > 0 Then HM2(lb_qd) = 1
         HE2(HE_) = 1
 
         If HM2(0) = 1 And HM2(3) = 1 And HM2(6) = 1 And HM2(9) = 1 And wx > 0 Then
