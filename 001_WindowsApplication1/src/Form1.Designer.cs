@@ -234,8 +234,14 @@ namespace WindowsApplication1
                 Microsoft.Win32.RegistryKey regkey;
                 regkey = Microsoft.Win32.Registry.CurrentUser;
                 regkey = regkey.CreateSubKey(@"software\SYSANOR15");
-                USER_ID = Conversions.ToInteger(Conversions.ToString(regkey.GetValue("USER_ID")));
-                regkey.Close();
+                try
+                {
+                    USER_ID = Conversions.ToInteger(Conversions.ToString(regkey.GetValue("USER_ID")));
+                }
+                finally
+                {
+                    regkey.Close();
+                }
             }
             catch (Exception ex)
             {
