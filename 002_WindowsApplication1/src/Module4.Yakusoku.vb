@@ -10,10 +10,10 @@ Partial Module Module4
         Dim LifeOK_hm As Integer
         Dim GakeM As Integer
 
-        Dim i, r, s, i2, wx, xx, lb_qd As Integer
+        Dim i, r, s, i2, wx, DaiKo, DaiKp As Integer
 
-        Dim wmx, ox, nz, wb, kan0 As Integer
-        Dim be_wmx, be_ox, be_nz, be_wb, be_kan0 As Integer
+        Dim Hikou_Dai, Shokushou_Dai, Zai_Dai, Kan_Dai, In_Dai As Integer
+        Dim Hikou_Nen, Shokushou_Nen, Zai_Nen, Kan_Nen, In_Nen As Integer
 
         Dim r1, s1, t1, u1, v1 As Integer
 
@@ -22,16 +22,16 @@ Partial Module Module4
         Dim Junkai_Yomi As Integer
         Dim Ha_Nenun As Integer
 
-        Dim Ktatumist_LifeOK_hm As Integer
-        Dim Ktatumist_LifeOK_he As Integer
-        Dim Ktatumist_Code_he As Integer
-        Dim Ktatumist_LifeOK_gake As Integer
+        Dim Step_hm As Integer
+        Dim Step_he As Integer
+        Dim Code_he As Integer
+        Dim Step_gake As Integer
         Dim Seiri_type As Integer
 
-        Dim Gogx_man, Gogx_Tyw As Integer
-        Dim psave2, Kago_Ari, StaH_Ari, Yukko_Ari As Integer
+        Dim Kyousei_Ari, Hikou_Ari As Integer
+        Dim Shokushou_Ari, Zai_Ari, Kan_Ari, In_Ari As Integer
 
-        Dim HM_, HE_ As Integer
+        Dim NenKo, NenKp As Integer
         Dim HMKO, HEKO, seigokang As Integer
         Dim HMKU, HEKU, seigosi As Integer
         Dim HMKO2 As Integer
@@ -43,7 +43,6 @@ Partial Module Module4
 
         Dim SE0, SE1, SE2, SE3 As Integer
         Dim H42, H211, H212 As Integer
-        Dim BH0, BS1, BT2 As Integer
         Dim KOSU2, KOSU4, KOSU5, K1012 As Integer
         Dim KanCount As Integer
         Dim RE1 As Boolean
@@ -56,9 +55,8 @@ Partial Module Module4
         Dim NK$, NQ$
 
         Dim DCode As String
-        Dim Mojix, Moji As String
+        Dim Moji As String
         Dim TE1%
-        Dim KKt As Integer
 
         Dim AD(24) As String
         AD(0) = "－－"
@@ -154,28 +152,28 @@ Partial Module Module4
         wx = 0
         If Junkai_Yomi > 0 Then wx = 1
 
-        xx = DKo(Junkai_Yomi)
-        lb_qd = DKp(Junkai_Yomi)
+        DaiKo = DKo(Junkai_Yomi)
+        DaiKp = DKp(Junkai_Yomi)
 
-        r = K10(ko(1), xx)
+        r = K10(ko(1), DaiKo)
         ' These flags hold 0 or -1, VB's True, so the bitwise Or/And tests in the formation blocks
         ' act as logical tests. Storing any other nonzero value here would change those results.
-        If r = 1 Or r = 2 Then wmx = -1
-        If r = 3 Or r = 4 Then ox = -1
-        If r = 5 Or r = 6 Then nz = -1
-        If r = 7 Or r = 8 Then wb = -1
-        If r = 9 Or r = 0 Then kan0 = -1
+        If r = 1 Or r = 2 Then Hikou_Dai = -1
+        If r = 3 Or r = 4 Then Shokushou_Dai = -1
+        If r = 5 Or r = 6 Then Zai_Dai = -1
+        If r = 7 Or r = 8 Then Kan_Dai = -1
+        If r = 9 Or r = 0 Then In_Dai = -1
 
         ' Nenkansi is split into a year stem (Mod 10) and a year branch (Mod 12). Example: 13
         ' gives stem 3 and branch 1.
-        HM_ = Nenkansi Mod 10
-        HE_ = Nenkansi Mod 12
-        r = K10(ko(1), HM_)
-        If r = 1 Or r = 2 Then be_wmx = -1
-        If r = 3 Or r = 4 Then be_ox = -1
-        If r = 5 Or r = 6 Then be_nz = -1
-        If r = 7 Or r = 8 Then be_wb = -1
-        If r = 9 Or r = 0 Then be_kan0 = -1
+        NenKo = Nenkansi Mod 10
+        NenKp = Nenkansi Mod 12
+        r = K10(ko(1), NenKo)
+        If r = 1 Or r = 2 Then Hikou_Nen = -1
+        If r = 3 Or r = 4 Then Shokushou_Nen = -1
+        If r = 5 Or r = 6 Then Zai_Nen = -1
+        If r = 7 Or r = 8 Then Kan_Nen = -1
+        If r = 9 Or r = 0 Then In_Nen = -1
 
         Dim By(10) As Integer
         ' By marks which star values occur among the five centre stars. Duplicates just set the
@@ -199,7 +197,7 @@ Partial Module Module4
 
 
         ' The ElseIf chain records at most one group of void patterns, checked in priority order.
-        ' The day-void (1) can join only the double-void case, at 197, or the day-and-month case.
+        ' The day-void (1) can join only the double-void case or the day-and-month case.
         If (kan(1) = 11 Or kan(1) = 12) And _
             (kp(2) = Kubou(0) Or kp(2) = Kubou(1)) And _
             (kp(3) = Kubou(0) Or kp(3) = Kubou(1)) Then
@@ -343,7 +341,7 @@ Partial Module Module4
 
             Next i2
 
-            ' The outer loop stops at 2, so pillar 3 is checked after the loop at 319. The day
+            ' The outer loop stops at 2, so pillar 3 is checked after the loop. The day
             ' values 41 and 42 are left out here because 日居中殺 already covers them.
             If IjyoKan(kan(i)) = True And kan(i) <> 41 And kan(i) <> 42 Then _
             Plus(14, Mid("西中東", i, 1) & " " & k10x(ko(i)) & k12x(kp(i)) & "　異常干支")
@@ -447,18 +445,18 @@ Partial Module Module4
         i2 = 6
         Do While i2 <= 8
             ' Any of J(6)–J(8) above 9 sets the natal break flag tested in every 【破格】 branch.
-            If J(i2) > 9 Then Gogx_man = -1
+            If J(i2) > 9 Then Kyousei_Ari = -1
             i2 = i2 + 1
         Loop
 
         i2 = 1
         Do While i2 <= 5
             r = J(i2)
-            If r = 1 Or r = 2 Then Gogx_Tyw = -1
-            If r = 3 Or r = 4 Then psave2 = -1
-            If r = 5 Or r = 6 Then Kago_Ari = -1
-            If r = 7 Or r = 8 Then StaH_Ari = -1
-            If r = 9 Or r = 0 Then Yukko_Ari = -1
+            If r = 1 Or r = 2 Then Hikou_Ari = -1
+            If r = 3 Or r = 4 Then Shokushou_Ari = -1
+            If r = 5 Or r = 6 Then Zai_Ari = -1
+            If r = 7 Or r = 8 Then Kan_Ari = -1
+            If r = 9 Or r = 0 Then In_Ari = -1
             i2 = i2 + 1
         Loop
 
@@ -466,39 +464,39 @@ Partial Module Module4
         LifeOK_hm = 0
         GakeM = 0
         If HMKO2 < 4 Then
-            Ktatumist_LifeOK_hm = -2
+            Step_hm = -2
         Else
-            Ktatumist_LifeOK_hm = 3
+            Step_hm = 3
         End If
 
-        Ktatumist_LifeOK_he = 0
-        Ktatumist_LifeOK_gake = 0
+        Step_he = 0
+        Step_gake = 0
 
         ' Shifts the day element forward and wraps it into 1–5. Example: HMKO2 = 4 gives 6, which
         ' wraps to 1.
-        Ktatumist_Code_he = HMKO2 + 2
-        If Ktatumist_Code_he > 5 Then Ktatumist_Code_he = Ktatumist_Code_he - 5
+        Code_he = HMKO2 + 2
+        If Code_he > 5 Then Code_he = Code_he - 5
 
 
         Seiri_type = 0
-        ' Each formation block follows the same order: set the Ktatumist_* inputs, call CHEC1,
+        ' Each formation block follows the same order: set the Step_* and Code_he inputs, call CHEC1,
         ' call CCo1 only when a branch union or half union exists, then call CHEC2. The result
         ' test reads LifeOK_hm and GakeM as those calls leave them.
-        CHEC1(LifeOK_hm, Ktatumist_LifeOK_hm, Seiri_type)
+        CHEC1(LifeOK_hm, Step_hm, Seiri_type)
         JUSH1$ = "" : JUSH2$ = ""
 
-        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Ktatumist_Code_he, JUSH1$, JUSH2$)
-        CHEC2(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Ktatumist_Code_he, Ktatumist_LifeOK_gake, JUSH1$, JUSH2$)
+        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
+        CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
         If LifeOK_hm > 0 And GakeM > 0 Then
             ' The break tiers are ordered natal stars first (【破格】), then the decade cycle (■,
-            ' flags taken from xx), then the year cycle (□, the be_ flags). Only the first tier
+            ' the _Dai flags), then the year cycle (□, the _Nen flags). Only the first tier
             ' that matches is recorded.
-            If Gogx_man Or Gogx_Tyw Or Yukko_Ari Then
+            If Kyousei_Ari Or Hikou_Ari Or In_Ari Then
                 Plus(501, "従財格【破格】")
-            ElseIf wmx Or kan0 Then
+            ElseIf Hikou_Dai Or In_Dai Then
                 Plus(502, "従財格 ■破格")
-            ElseIf be_wmx Or be_kan0 Then
+            ElseIf Hikou_Nen Or In_Nen Then
                 Plus(503, "従財格 □破格")
             Else
                 Plus(504, "従財格")
@@ -507,38 +505,38 @@ Partial Module Module4
         End If
 
         If HMKO2 < 3 Then
-            Ktatumist_LifeOK_hm = -3
+            Step_hm = -3
         Else
-            Ktatumist_LifeOK_hm = 2
+            Step_hm = 2
         End If
 
-        Ktatumist_Code_he = HMKO2 + 3
-        If Ktatumist_Code_he > 5 Then Ktatumist_Code_he = Ktatumist_Code_he - 5
+        Code_he = HMKO2 + 3
+        If Code_he > 5 Then Code_he = Code_he - 5
 
         Seiri_type = 0
-        CHEC1(LifeOK_hm, Ktatumist_LifeOK_hm, Seiri_type)
-        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Ktatumist_Code_he, JUSH1$, JUSH2$)
-        CHEC2(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Ktatumist_Code_he, Ktatumist_LifeOK_gake, JUSH1$, JUSH2$)
+        CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
+        CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
         If LifeOK_hm > 0 And GakeM > 0 Then
             ' J6 maps the month branch to a stem. A relation of 7 from the day stem picks the 殺
             ' wording over the 官 wording.
             If K10(ko(1), J6(kp(2))) = 7 Then
-                If Gogx_man Or Gogx_Tyw Or psave2 Then
+                If Kyousei_Ari Or Hikou_Ari Or Shokushou_Ari Then
                     Plus(505, "従殺格【破格】")
-                ElseIf wmx Or ox Then
+                ElseIf Hikou_Dai Or Shokushou_Dai Then
                     Plus(506, "従殺格 ■破格")
-                ElseIf be_wmx Or be_ox Then
+                ElseIf Hikou_Nen Or Shokushou_Nen Then
                     Plus(507, "従殺格 □破格")
                 Else
                     Plus(508, "従殺格")
                 End If
             Else
-                If Gogx_man Or Gogx_Tyw Or psave2 Then
+                If Kyousei_Ari Or Hikou_Ari Or Shokushou_Ari Then
                     Plus(509, "従官格【破格】")
-                ElseIf wmx Or ox Then
+                ElseIf Hikou_Dai Or Shokushou_Dai Then
                     Plus(510, "従官格 ■破格")
-                ElseIf be_wmx Or be_ox Then
+                ElseIf Hikou_Nen Or Shokushou_Nen Then
                     Plus(511, "従官格 □破格")
                 Else
                     Plus(512, "従官格")
@@ -548,25 +546,25 @@ Partial Module Module4
         End If
 
         If HMKO2 < 5 Then
-            Ktatumist_LifeOK_hm = -1
+            Step_hm = -1
         Else
-            Ktatumist_LifeOK_hm = 4
+            Step_hm = 4
         End If
 
-        Ktatumist_Code_he = HMKO2 + 1
-        If Ktatumist_Code_he > 5 Then Ktatumist_Code_he = Ktatumist_Code_he - 5
+        Code_he = HMKO2 + 1
+        If Code_he > 5 Then Code_he = Code_he - 5
 
         Seiri_type = 0
-        CHEC1(LifeOK_hm, Ktatumist_LifeOK_hm, Seiri_type)
-        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Ktatumist_Code_he, JUSH1$, JUSH2$)
-        CHEC2(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Ktatumist_Code_he, Ktatumist_LifeOK_gake, JUSH1$, JUSH2$)
+        CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
+        CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
         If LifeOK_hm > 0 And GakeM > 0 Then
-            If Gogx_man Or Gogx_Tyw Or StaH_Ari Or Yukko_Ari Then
+            If Kyousei_Ari Or Hikou_Ari Or Kan_Ari Or In_Ari Then
                 Plus(513, "従生格【破格】")
-            ElseIf wmx Or wb Or kan0 Then
+            ElseIf Hikou_Dai Or Kan_Dai Or In_Dai Then
                 Plus(514, "従生格 ■破格")
-            ElseIf be_wmx Or be_wb Or be_kan0 Then
+            ElseIf Hikou_Nen Or Kan_Nen Or In_Nen Then
                 Plus(515, "従生格 □破格")
             Else
                 Plus(516, "従生格")
@@ -576,53 +574,53 @@ Partial Module Module4
 
 
         If HMKO2 > 3 Then
-            Ktatumist_LifeOK_hm = 3
+            Step_hm = 3
         Else
-            Ktatumist_LifeOK_hm = -2
+            Step_hm = -2
         End If
 
         If HMKO2 > 4 Then
 
-            Ktatumist_LifeOK_he = 4
+            Step_he = 4
         Else
-            Ktatumist_LifeOK_he = -1
+            Step_he = -1
         End If
 
 
         Seiri_type = 0
-        CHEC3(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Seiri_type)
+        CHEC3(LifeOK_hm, GakeM, Step_hm, Step_he, Seiri_type)
 
-        Ktatumist_Code_he = HMKO2 + 2
-        If Ktatumist_Code_he > 5 Then Ktatumist_Code_he = Ktatumist_Code_he - 5
+        Code_he = HMKO2 + 2
+        If Code_he > 5 Then Code_he = Code_he - 5
 
-        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Ktatumist_Code_he, JUSH1$, JUSH2$)
+        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
 
-        Ktatumist_LifeOK_he = 0
-        CHEC2(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Ktatumist_Code_he, Ktatumist_LifeOK_gake, JUSH1$, JUSH2$)
+        Step_he = 0
+        CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
-        ' This is a second attempt with Ktatumist_LifeOK_gake = -1, and it runs only if the first
+        ' This is a second attempt with Step_gake = -1, and it runs only if the first
         ' pass left either result at zero.
         If LifeOK_hm = 0 Or GakeM = 0 Then
-            Ktatumist_LifeOK_gake = -1
+            Step_gake = -1
             Seiri_type = 0
-            CHEC1(LifeOK_hm, Ktatumist_LifeOK_hm, Seiri_type)
+            CHEC1(LifeOK_hm, Step_hm, Seiri_type)
             If HMKO2 > 4 Then
-                Ktatumist_LifeOK_he = 4
+                Step_he = 4
             Else
-                Ktatumist_LifeOK_he = -1
+                Step_he = -1
             End If
-            If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Ktatumist_Code_he, JUSH1$, JUSH2$)
+            If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
 
-            CHEC2(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Ktatumist_Code_he, Ktatumist_LifeOK_gake, JUSH1$, JUSH2$)
+            CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
         End If
 
         If LifeOK_hm > 0 And GakeM > 0 Then
-            If Gogx_man Or Gogx_Tyw Or Yukko_Ari Then
+            If Kyousei_Ari Or Hikou_Ari Or In_Ari Then
                 Plus(517, "従生財格【破格】")
-            ElseIf wmx Or kan0 Then
+            ElseIf Hikou_Dai Or In_Dai Then
                 Plus(518, "従生財格 ■破格")
-            ElseIf be_wmx Or be_kan0 Then
+            ElseIf Hikou_Nen Or In_Nen Then
                 Plus(519, "従生財格 □破格")
             Else
                 Plus(520, "従生財格")
@@ -631,62 +629,62 @@ Partial Module Module4
         End If
 
         If HMKO2 < 3 Then
-            Ktatumist_LifeOK_hm = -3
+            Step_hm = -3
         Else
-            Ktatumist_LifeOK_hm = 2
+            Step_hm = 2
         End If
 
         If HMKO2 < 2 Then
-            Ktatumist_LifeOK_he = -4
+            Step_he = -4
         Else
-            Ktatumist_LifeOK_he = 1
+            Step_he = 1
         End If
 
         Seiri_type = 0
-        CHEC3(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Seiri_type)
+        CHEC3(LifeOK_hm, GakeM, Step_hm, Step_he, Seiri_type)
 
-        Ktatumist_Code_he = HMKO2 + 3
-        If Ktatumist_Code_he > 5 Then Ktatumist_Code_he = Ktatumist_Code_he - 5
-        Ktatumist_LifeOK_gake = 0
-        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Ktatumist_Code_he, JUSH1$, JUSH2$)
+        Code_he = HMKO2 + 3
+        If Code_he > 5 Then Code_he = Code_he - 5
+        Step_gake = 0
+        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
 
-        Ktatumist_LifeOK_he = 0
-        ' CHEC2 runs here only if CHEC1 succeeded. The retry at 605 covers the other case.
-        If LifeOK_hm > 0 Then CHEC2(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Ktatumist_Code_he, Ktatumist_LifeOK_gake, JUSH1$, JUSH2$)
+        Step_he = 0
+        ' CHEC2 runs here only if CHEC1 succeeded. The retry below covers the other case.
+        If LifeOK_hm > 0 Then CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
         If LifeOK_hm = 0 Or GakeM = 0 Then
             If HMKO2 < 2 Then
-                Ktatumist_LifeOK_he = -4
+                Step_he = -4
             Else
-                Ktatumist_LifeOK_he = 1
+                Step_he = 1
             End If
 
-            Ktatumist_LifeOK_gake = 1
+            Step_gake = 1
             Seiri_type = 0
-            CHEC1(LifeOK_hm, Ktatumist_LifeOK_hm, Seiri_type)
-            If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Ktatumist_Code_he, JUSH1$, JUSH2$)
+            CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+            If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
 
-            CHEC2(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Ktatumist_Code_he, Ktatumist_LifeOK_gake, JUSH1$, JUSH2$)
+            CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
 
         End If
         If LifeOK_hm > 0 And GakeM > 0 Then
             If K10(ko(1), J6(kp(2))) = 7 Then
-                If Gogx_man Or Gogx_Tyw Or psave2 Or Kago_Ari Then
+                If Kyousei_Ari Or Hikou_Ari Or Shokushou_Ari Or Zai_Ari Then
                     Plus(525, "殺印相生格【破格】")
-                ElseIf wmx Or ox Or nz Then
+                ElseIf Hikou_Dai Or Shokushou_Dai Or Zai_Dai Then
                     Plus(526, "殺印相生格 ■破格")
-                ElseIf be_wmx Or be_ox Or be_nz Then
+                ElseIf Hikou_Nen Or Shokushou_Nen Or Zai_Nen Then
                     Plus(527, "殺印相生格 □破格")
                 Else
                     Plus(528, "殺印相生格")
                 End If
             Else
-                If Gogx_man Or Gogx_Tyw Or psave2 Or Kago_Ari Then
+                If Kyousei_Ari Or Hikou_Ari Or Shokushou_Ari Or Zai_Ari Then
                     Plus(521, "官印相生格【破格】")
-                ElseIf wmx Or ox Or nz Then
+                ElseIf Hikou_Dai Or Shokushou_Dai Or Zai_Dai Then
                     Plus(522, "官印相生格 ■破格")
-                ElseIf be_wmx Or be_ox Or be_nz Then
+                ElseIf Hikou_Nen Or Shokushou_Nen Or Zai_Nen Then
                     Plus(523, "官印相生格 □破格")
                 Else
                     Plus(524, "官印相生格")
@@ -696,20 +694,20 @@ Partial Module Module4
         End If
 
 
-        Ktatumist_LifeOK_hm = 0
-        Ktatumist_LifeOK_he = 0
-        Ktatumist_Code_he = HMKO2
-        Ktatumist_LifeOK_gake = 0
+        Step_hm = 0
+        Step_he = 0
+        Code_he = HMKO2
+        Step_gake = 0
         Seiri_type = 1
-        CHEC1(LifeOK_hm, Ktatumist_LifeOK_hm, Seiri_type)
+        CHEC1(LifeOK_hm, Step_hm, Seiri_type)
         ' When a stem union has formed, the formation is judged on the transformed element instead
         ' of the day stem's own element.
         If KangoYakusoku_Seiritu = True Then
             HMKO2 = GogKan(KANGOGO(ko(1)))
-            Ktatumist_Code_he = HMKO2
+            Code_he = HMKO2
         End If
-        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Ktatumist_Code_he, JUSH1$, JUSH2$)
-        CHEC2(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Ktatumist_Code_he, Ktatumist_LifeOK_gake, JUSH1$, JUSH2$)
+        If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
+        CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
         ' A matching directional trio (Sani_No) counts as full strength 4 even when CHEC2 gave
         ' nothing. TT4 maps Sani_No 1–4 to an element number.
@@ -744,15 +742,15 @@ Partial Module Module4
             LifeTbl(8) = -2
 
             For i = 1 To 4
-                Ktatumist_LifeOK_he = LifeTbl(i)
+                Step_he = LifeTbl(i)
 
                 Seiri_type = 1
-                CHEC3(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Seiri_type)
+                CHEC3(LifeOK_hm, GakeM, Step_hm, Step_he, Seiri_type)
 
                 If KangoYakusoku_Seiritu = True Then
                     HMKO2 = GogKan(KANGOGO(ko(1)))
-                    Ktatumist_Code_he = HMKO2
-                    CCo1(Ktatumist_Code_he, JUSH1$, JUSH2$)
+                    Code_he = HMKO2
+                    CCo1(Code_he, JUSH1$, JUSH2$)
 
                 End If
 
@@ -765,10 +763,10 @@ Partial Module Module4
                 LifeTbl(4) = 2
                 If HMKO2 < 3 Then LifeTbl(4) = -3
 
-                Ktatumist_LifeOK_he = 0
-                Ktatumist_LifeOK_gake = 0
+                Step_he = 0
+                Step_gake = 0
 
-                CHEC2(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Ktatumist_Code_he, Ktatumist_LifeOK_gake, JUSH1$, JUSH2$)
+                CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
                 If GakeM = 0 Then
                     If HMKO2 = 1 And Sango_No = 1 Then
@@ -805,11 +803,11 @@ Partial Module Module4
 
 
                 Seiri_type = 1
-                CHEC1(LifeOK_hm, Ktatumist_LifeOK_hm, Seiri_type)
+                CHEC1(LifeOK_hm, Step_hm, Seiri_type)
 
                 If KangoYakusoku_Seiritu = True Then
                     HMKO2 = GogKan(KANGOGO(ko(1)))
-                    Ktatumist_Code_he = HMKO2
+                    Code_he = HMKO2
 
                     LifeTbl(1) = -1
                     If HMKO2 = 5 Then LifeTbl(1) = 4
@@ -822,9 +820,9 @@ Partial Module Module4
 
                 End If
 
-                Ktatumist_LifeOK_he = LifeTbl(i)
-                Ktatumist_LifeOK_gake = LifeTbl(i + 4)
-                CHEC2(LifeOK_hm, GakeM, Ktatumist_LifeOK_hm, Ktatumist_LifeOK_he, Ktatumist_Code_he, Ktatumist_LifeOK_gake, JUSH1$, JUSH2$)
+                Step_he = LifeTbl(i)
+                Step_gake = LifeTbl(i + 4)
+                CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
                 If LifeOK_hm > 0 And GakeM > 0 Then Exit For
 
@@ -834,12 +832,12 @@ Partial Module Module4
         ' Resets the results so the stem-only check starts from zero instead of the last try in
         ' the loop.
         HMKO2 = HMKO
-        Ktatumist_LifeOK_hm = 0
+        Step_hm = 0
         LifeOK_hm = 0
         GakeM = 0
 
         Seiri_type = 1
-        CHEC1(LifeOK_hm, Ktatumist_LifeOK_hm, Seiri_type)
+        CHEC1(LifeOK_hm, Step_hm, Seiri_type)
 
         If LifeOK_hm > 0 And HMKON = 0 Then
             If KangoYakusoku_Seiritu = True Then HMKO2 = GogKan(KANGOGO(ko(1)))
@@ -903,7 +901,7 @@ Partial Module Module4
         Next
 
         ' Maps i + 1 onto element numbers while skipping 3: the results are 1, 2, 4, 5. Element 3
-        ' is set only by the earth checks at 885.
+        ' is set only by the earth checks below.
         If Junkai_Yomi > 2 Then Junkai_Yomi = Junkai_Yomi + 1
 
         ' The three-union and then the directional trio override the scan above, and since Sani_No
@@ -1032,7 +1030,7 @@ Partial Module Module4
                    HMKUN <> 2 Then
 
                 For i = 1 To 3
-                    s = KK(kp(i), HE_)
+                    s = KK(kp(i), NenKp)
                     If s = 4 Or s = 7 Or s = 16 Or s = 18 Then
                         Ha_Nenun = 2
                         Exit For
@@ -1042,7 +1040,7 @@ Partial Module Module4
                 If wx > 0 Then
 
                     For i = 1 To 3
-                        r = KK(kp(i), lb_qd)
+                        r = KK(kp(i), DaiKp)
                         If r = 4 Or r = 7 Or r = 16 Or r = 18 Then
                             Junkai_Yomi = 1
                             Exit For
@@ -1128,13 +1126,10 @@ Partial Module Module4
           Kubou(0) = kp(2) Or Kubou(0) = kp(3) Or _
           Kubou(1) = kp(2) Or Kubou(1) = kp(3) Then H42 = 0
 
-        BH0 = kp(1)
-        BS1 = kp(2)
-        BT2 = kp(3)
 
         H211 = -1
 
-        ' H211 defaults to -1, so the test at 1913 passes. 0 disables that block.
+        ' H211 defaults to -1, so the 雑気 test below passes. 0 disables that block.
         If mGETSI(kp(1), kp(2), kp(3)) = 0 Or Kubou(0) = kp(2) Or Kubou(1) = kp(2) Then
             H211 = 0
         End If
@@ -1167,9 +1162,9 @@ Partial Module Module4
 
 
                 If K12(ko(5), kp(2)) = 11 Then
-                    If K12(ko(5), lb_qd) = 6 And wx > 0 Then
+                    If K12(ko(5), DaiKp) = 6 And wx > 0 Then
                         Plus(555, "食禄同宮 ■食禄入墓格")
-                    ElseIf K12(ko(5), HE_) = 6 Then
+                    ElseIf K12(ko(5), NenKp) = 6 Then
                         Plus(556, "食禄同宮 □食禄入墓格")
                     Else
                         Plus(557, "食禄同宮格")
@@ -1221,10 +1216,10 @@ Partial Module Module4
 
                 If H42 = 0 Then KOSU2 = 0
 
-                If mHAKAI(hm_r1) Or mHAKAI(he_r1) Or mGETSI(BH0, BS1, BT2) = 0 Then KOSU2 = 0
+                If mHAKAI(hm_r1) Or mHAKAI(he_r1) Or mGETSI(kp(1), kp(2), kp(3)) = 0 Then KOSU2 = 0
 
                 If KOSU4 = 1 And wx > 0 Then
-                    If K10(ko(1), xx) = 7 Or K10(ko(1), xx) = 8 Then KOSU5 = 1
+                    If K10(ko(1), DaiKo) = 7 Or K10(ko(1), DaiKo) = 8 Then KOSU5 = 1
 
                 End If
 
@@ -1251,10 +1246,10 @@ Partial Module Module4
 
                 If H42 = 0 Then KOSU2 = 0
 
-                If mHAKAI(hm_r1) Or mHAKAI(he_r1) Or mGETSI(BH0, BS1, BT2) = 0 Then KOSU2 = 0
+                If mHAKAI(hm_r1) Or mHAKAI(he_r1) Or mGETSI(kp(1), kp(2), kp(3)) = 0 Then KOSU2 = 0
 
                 If KOSU4 = 1 And wx > 0 Then
-                    If K10(ko(1), xx) = 7 Or K10(ko(1), xx) = 8 Then KOSU5 = 1
+                    If K10(ko(1), DaiKo) = 7 Or K10(ko(1), DaiKo) = 8 Then KOSU5 = 1
 
                 End If
 
@@ -1302,7 +1297,7 @@ Partial Module Module4
 
                 If H42 = 0 Then KOSU2 = 0
 
-                If mHAKAI(hm_r1) Or mHAKAI(he_r1) Or mGETSI(BH0, BS1, BT2) = 0 Then KOSU2 = 0
+                If mHAKAI(hm_r1) Or mHAKAI(he_r1) Or mGETSI(kp(1), kp(2), kp(3)) = 0 Then KOSU2 = 0
 
                 If Kubou(0) = kp(2) Or Kubou(1) = kp(2) Then H212 = 0
                 If hm_r1 = 2 Or hm_r1 = 4 Or hm_r1 = 5 Or hm_r1 = 7 Or hm_r1 = 8 Or hm_r1 > 9 Then H212 = 0
@@ -1333,7 +1328,7 @@ Partial Module Module4
 
                 If J(4) = 9 Or J(4) = 0 Or J(5) = 9 Or J(5) = 0 Then KOSU2 = 0
                 If H42 = 0 Then KOSU2 = 0
-                If mGETSI(BH0, BS1, BT2) = 0 Then KOSU2 = 0
+                If mGETSI(kp(1), kp(2), kp(3)) = 0 Then KOSU2 = 0
 
                 If mHAKAI(hm_r1) Or mHAKAI(he_r1) Then H212 = 1
                 If KOSU2 = 1 And H212 = 0 And K1012 = 1 Then
@@ -1352,7 +1347,7 @@ Partial Module Module4
 
                 If H42 = 0 Then KOSU2 = 0
 
-                If mHAKAI(hm_r1) Or mHAKAI(he_r1) Or mGETSI(BH0, BS1, BT2) = 0 Then KOSU2 = 0
+                If mHAKAI(hm_r1) Or mHAKAI(he_r1) Or mGETSI(kp(1), kp(2), kp(3)) = 0 Then KOSU2 = 0
 
                 If KOSU2 = 1 Then
                     Plus(568, "正気印綬格")
@@ -1376,7 +1371,7 @@ Partial Module Module4
                kp(1) <> 7 And _
                kp(2) <> 7 And _
                kp(3) <> 7 Then
-                If lb_qd = 2 Or lb_qd = 11 Then
+                If DaiKp = 2 Or DaiKp = 11 Then
                     Plus(573, "時墓格 ■大運")
                     RE1 = False
                 End If
@@ -1391,7 +1386,7 @@ Partial Module Module4
                kp(1) <> 1 And _
                kp(2) <> 1 And _
                kp(3) <> 1 Then
-                If lb_qd = 8 Or lb_qd = 11 Then
+                If DaiKp = 8 Or DaiKp = 11 Then
 
                     Plus(573, "時墓格 ■大運")
                     RE1 = False
@@ -1408,7 +1403,7 @@ Partial Module Module4
                kp(1) <> 10 And _
                kp(2) <> 10 And _
                kp(3) <> 10 Then
-                If lb_qd = 5 Or lb_qd = 11 Then
+                If DaiKp = 5 Or DaiKp = 11 Then
                     Plus(573, "時墓格 ■大運")
                     RE1 = False
 
@@ -1424,7 +1419,7 @@ Partial Module Module4
                kp(1) <> 10 And _
                kp(2) <> 4 And _
                kp(3) <> 4 Then
-                If lb_qd = 5 Or lb_qd = 8 Then
+                If DaiKp = 5 Or DaiKp = 8 Then
                     Plus(573, "時墓格 ■大運")
                     RE1 = False
                 End If
@@ -1444,7 +1439,7 @@ Partial Module Module4
                kp(1) <> 7 And _
                kp(2) <> 7 And _
                kp(3) <> 7 Then
-                If HE_ = 2 Or HE_ = 11 Then
+                If NenKp = 2 Or NenKp = 11 Then
                     Plus(574, "時墓格 □年運")
 
                 End If
@@ -1458,7 +1453,7 @@ Partial Module Module4
                kp(1) <> 1 And _
                kp(2) <> 1 And _
                kp(3) <> 1 Then
-                If HE_ = 8 Or HE_ = 11 Then
+                If NenKp = 8 Or NenKp = 11 Then
                     Plus(574, "時墓格 □年運")
                 End If
 
@@ -1472,7 +1467,7 @@ Partial Module Module4
                kp(1) <> 10 And _
                kp(2) <> 10 And _
                kp(3) <> 10 Then
-                If HE_ = 5 Or HE_ = 11 Then
+                If NenKp = 5 Or NenKp = 11 Then
                     Plus(574, "時墓格 □年運")
                 End If
             ElseIf (kp(1) = 11 Or kp(2) = 11 Or kp(3) = 11) And _
@@ -1485,7 +1480,7 @@ Partial Module Module4
                kp(1) <> 10 And _
                kp(2) <> 4 And _
                kp(3) <> 4 Then
-                If HE_ = 5 Or HE_ = 8 Then
+                If NenKp = 5 Or NenKp = 8 Then
                     Plus(574, "時墓格 □年運")
 
                 End If
@@ -1513,14 +1508,14 @@ Partial Module Module4
         HE(kp(2)) = 1
         HE(kp(3)) = 1
 
-        If wx > 0 Then HM(lb_qd) = 1
-        HE(HE_) = 1
+        If wx > 0 Then HM(DaiKp) = 1
+        HE(NenKp) = 1
 
         If ko(1) Mod 2 = 0 Then
             If Sango_No = 3 Then
-                If lb_qd = 3 And ko(1) = 8 Then
+                If DaiKp = 3 And ko(1) = 8 Then
                     Plus(576, "福徳秀気格―陰" & Gogyo(CInt(ko(1) / 2)) & "格 ■天乙貴人")
-                ElseIf HE_ = 3 And ko(1) = 8 Then
+                ElseIf NenKp = 3 And ko(1) = 8 Then
                     Plus(577, "福徳秀気格―陰" & Gogyo(CInt(ko(1) / 2)) & "格 □天乙貴人")
                 ElseIf ko(1) = 0 And kp(2) = 6 Then
                     Plus(578, "福徳秀気格―陰" & Gogyo(CInt(ko(1) / 2)) & "格【臨風位】")
@@ -1548,9 +1543,9 @@ Partial Module Module4
             If HM(0) = 3 Then
                 Plus(594, "六甲印徳格")
             Else
-                HM(lb_qd) = HM(lb_qd) + 1
+                HM(DaiKp) = HM(DaiKp) + 1
 
-                If HM(0) = 2 And HE_ = 0 Then
+                If HM(0) = 2 And NenKp = 0 Then
                     Plus(594, "六甲印徳格 □年運")
 
                 End If
@@ -1558,7 +1553,7 @@ Partial Module Module4
         End If
 
         If ko(1) = 1 And kp(2) = 0 Then
-            HM(HE_) = HM(HE_) + 1
+            HM(NenKp) = HM(NenKp) + 1
             If HM(2) = 1 And HM(6) = 1 And HM(10) = 1 Then
                 Plus(595, "六甲趨乾格 □年運")
             End If
@@ -1571,11 +1566,11 @@ Partial Module Module4
             If (mHA(hm_r1) Or mHA(he_r1) Or mHA(hm_s1)) And _
                    (mGAI(hm_r1) Or mGAI(he_r1) Or mGAI(hm_s1)) Then
                 If wx > 0 And _
-                    (mSIGO(KK(kp(1), lb_qd)) Or mSIGO(KK(kp(2), lb_qd)) Or mSIGO(KK(kp(3), lb_qd))) And _
-                    (mSANGO(KK(kp(1), lb_qd)) Or mSANGO(KK(kp(2), lb_qd)) Or mSANGO(KK(kp(3), lb_qd))) Then
+                    (mSIGO(KK(kp(1), DaiKp)) Or mSIGO(KK(kp(2), DaiKp)) Or mSIGO(KK(kp(3), DaiKp))) And _
+                    (mSANGO(KK(kp(1), DaiKp)) Or mSANGO(KK(kp(2), DaiKp)) Or mSANGO(KK(kp(3), DaiKp))) Then
                     Plus(597, "破官格 ■大運")
-                ElseIf (mSIGO(KK(kp(1), HE_)) Or mSIGO(KK(kp(2), HE_)) Or mSIGO(KK(kp(3), HE_))) And _
-                   (mSANGO(KK(kp(1), HE_)) Or mSANGO(KK(kp(2), HE_)) Or mSANGO(KK(kp(3), HE_))) Then
+                ElseIf (mSIGO(KK(kp(1), NenKp)) Or mSIGO(KK(kp(2), NenKp)) Or mSIGO(KK(kp(3), NenKp))) And _
+                   (mSANGO(KK(kp(1), NenKp)) Or mSANGO(KK(kp(2), NenKp)) Or mSANGO(KK(kp(3), NenKp))) Then
                     Plus(598, "破官格 □年運")
                 End If
             End If
@@ -1584,9 +1579,9 @@ Partial Module Module4
         If J(6) <> 11 And J(7) <> 11 And J(8) <> 11 Then
             If J(6) = 1 And J(7) = 1 Then
                 If hm_r1 <> 1 And hm_r1 <> 3 And hm_r1 <> 9 And hm_r1 <> 10 And hm_r1 <> 19 Then
-                    If K12(ko(1), lb_qd) = 11 And wx > 0 Then
+                    If K12(ko(1), DaiKp) = 11 And wx > 0 Then
                         Plus(599, "冲禄格 ■破格")
-                    ElseIf K12(ko(1), HE_) = 11 Then
+                    ElseIf K12(ko(1), NenKp) = 11 Then
                         Plus(600, "冲禄格 □破格")
                     Else
                         Plus(601, "冲禄格")
@@ -1595,9 +1590,9 @@ Partial Module Module4
 
             ElseIf (J(6) = 1 And J(8) = 1) Or (J(7) = 1 And J(8) = 1) Then
 
-                If K12(ko(1), lb_qd) = 11 And wx > 0 Then
+                If K12(ko(1), DaiKp) = 11 And wx > 0 Then
                     Plus(602, "冲禄格[下] ■破格")
-                ElseIf K12(ko(1), HE_) = 11 Then
+                ElseIf K12(ko(1), NenKp) = 11 Then
                     Plus(603, "冲禄格[下] □破格")
                 Else
                     Plus(604, "冲禄格[下]")
@@ -1612,9 +1607,9 @@ Partial Module Module4
         If (J(5) = 0 And K12(ko(3), kp(1)) > 6 Or u1 = 0 And K12(ko(2), kp(1)) > 6) And _
            K12(ko(1), kp(1)) = 9 Then
 
-            If wx > 0 And (KANGOAITE(ko(1)) = xx Or mTUU(KK(kp(1), lb_qd))) Then
+            If wx > 0 And (KANGOAITE(ko(1)) = DaiKo Or mTUU(KK(kp(1), DaiKp))) Then
                 Plus(605, "生処集生格 ■破格")
-            ElseIf KANGOAITE(ko(1)) = HM_ Or mTUU(KK(kp(1), HE_)) Then
+            ElseIf KANGOAITE(ko(1)) = NenKo Or mTUU(KK(kp(1), NenKp)) Then
                 Plus(606, "生処集生格 □破格")
             Else
                 Plus(607, "生処集生格")
@@ -1636,30 +1631,30 @@ Partial Module Module4
         If KOSU2 = 1 Then
 
             If wx > 0 And _
-                  (K10(ko(1), xx) = 5 Or K10(ko(1), xx) = 6) And _
-                  lb_qd <> Kubou(0) And _
-                  lb_qd <> Kubou(1) And _
-                  mHAKAI(KK(kp(1), lb_qd)) = 0 And _
-                  mHAKAI(KK(kp(2), lb_qd)) = 0 And _
-                  mHAKAI(KK(kp(3), lb_qd)) = 0 Then
+                  (K10(ko(1), DaiKo) = 5 Or K10(ko(1), DaiKo) = 6) And _
+                  DaiKp <> Kubou(0) And _
+                  DaiKp <> Kubou(1) And _
+                  mHAKAI(KK(kp(1), DaiKp)) = 0 And _
+                  mHAKAI(KK(kp(2), DaiKp)) = 0 And _
+                  mHAKAI(KK(kp(3), DaiKp)) = 0 Then
 
                 Plus(608, "八専禄旺格 ■専禄運格")
 
-            ElseIf (K10(ko(1), HM_) = 5 Or K10(ko(1), HM_) = 6) And _
-                   HE_ <> Kubou(0) And _
-                   HE_ <> Kubou(1) And _
-                   mHAKAI(KK(kp(1), HE_)) = 0 And _
-                   mHAKAI(KK(kp(2), HE_)) = 0 And _
-                   mHAKAI(KK(kp(3), HE_)) = 0 Then
+            ElseIf (K10(ko(1), NenKo) = 5 Or K10(ko(1), NenKo) = 6) And _
+                   NenKp <> Kubou(0) And _
+                   NenKp <> Kubou(1) And _
+                   mHAKAI(KK(kp(1), NenKp)) = 0 And _
+                   mHAKAI(KK(kp(2), NenKp)) = 0 And _
+                   mHAKAI(KK(kp(3), NenKp)) = 0 Then
                 Plus(609, "八専禄旺格 □専禄運格")
             ElseIf wx > 0 And _
-                    (KANGOAITE(ko(1)) = xx And mGAI(KK(kp(1), lb_qd)) Or _
-                     mTUU(KK(kp(1), lb_qd)) Or _
-                     GogKan(ko(1)) = GogKan(xx)) Then
+                    (KANGOAITE(ko(1)) = DaiKo And mGAI(KK(kp(1), DaiKp)) Or _
+                     mTUU(KK(kp(1), DaiKp)) Or _
+                     GogKan(ko(1)) = GogKan(DaiKo)) Then
                 Plus(610, "八専禄旺格 ■破格")
-            ElseIf KANGOAITE(ko(1)) = HM_ And mGAI(KK(kp(1), HE_)) Or _
-                    mTUU(KK(kp(1), HE_)) Or _
-                    GogKan(ko(1)) = GogKan(HM_) Then
+            ElseIf KANGOAITE(ko(1)) = NenKo And mGAI(KK(kp(1), NenKp)) Or _
+                    mTUU(KK(kp(1), NenKp)) Or _
+                    GogKan(ko(1)) = GogKan(NenKo) Then
                 Plus(611, "八専禄旺格 □破格")
             Else
                 Plus(612, "八専禄旺格")
@@ -1672,27 +1667,27 @@ Partial Module Module4
                mHAKAI(hm_r1) Or mHAKAI(he_r1) Then r = -1
 
             TaiunHit = 0
-            If lb_qd = 3 Or lb_qd = 6 Or lb_qd = 0 Then TaiunHit = -1
+            If DaiKp = 3 Or DaiKp = 6 Or DaiKp = 0 Then TaiunHit = -1
 
             NenunHit = 0
-            If HE_ = 3 Or HE_ = 6 Or HE_ = 0 Then NenunHit = -1
+            If NenKp = 3 Or NenKp = 6 Or NenKp = 0 Then NenunHit = -1
 
 
             If ko(1) = 5 Then
                 ' wx is 1, not -1, and this And is bitwise. It is true only because every
                 ' right-hand operand is 0 or -1: 1 And -1 = 1, but 1 And 2 would be 0.
                 If wx And (TaiunHit Or _
-                  CType(lb_qd = 4, Integer) Or _
-                  CType(xx = 1, Integer) Or _
-                  CType(xx = 2, Integer) Or _
-                  CType(xx = 3, Integer)) Then
+                  DaiKp = 4 Or _
+                  DaiKo = 1 Or _
+                  DaiKo = 2 Or _
+                  DaiKo = 3) Then
                     Plus(614, "専食合禄格 ■破格")
 
                 ElseIf NenunHit Or _
-                    CType(HE_ = 4, Integer) Or _
-                    CType(HM_ = 1, Integer) Or _
-                    CType(HM_ = 2, Integer) Or _
-                    CType(HM_ = 3, Integer) Then
+                    NenKp = 4 Or _
+                    NenKo = 1 Or _
+                    NenKo = 2 Or _
+                    NenKo = 3 Then
                     Plus(615, "専食合禄格 □破格")
                 ElseIf r <> 0 Then
                     Plus(619, "専食合禄格【破格】")
@@ -1702,17 +1697,17 @@ Partial Module Module4
 
             ElseIf ko(1) = 0 Then
                 If wx And (TaiunHit Or _
-                      CType(xx = 3, Integer) Or _
-                      CType(xx = 4, Integer) Or _
-                   CType(xx = 5, Integer) Or _
-                   CType(xx = 6, Integer)) Then
+                      DaiKo = 3 Or _
+                      DaiKo = 4 Or _
+                   DaiKo = 5 Or _
+                   DaiKo = 6) Then
 
                     Plus(617, "専印合禄格 ■破格")
                 ElseIf NenunHit Or _
-                     CType(HM_ = 3, Integer) Or _
-                     CType(HM_ = 4, Integer) Or _
-                     CType(HM_ = 5, Integer) Or _
-                     CType(HM_ = 6, Integer) Then
+                     NenKo = 3 Or _
+                     NenKo = 4 Or _
+                     NenKo = 5 Or _
+                     NenKo = 6 Then
                     Plus(618, "専印合禄格 □破格")
                 ElseIf r <> 0 Then
                     Plus(620, "専印合禄格【破格】")
@@ -1724,8 +1719,8 @@ Partial Module Module4
         End If
 
 
-        r = KK(kp(1), HE_)
-        s = KK(kp(1), lb_qd)
+        r = KK(kp(1), NenKp)
+        s = KK(kp(1), DaiKp)
 
 
         If ko(2) = KANGOAITE(ko(1)) And _
@@ -1741,14 +1736,14 @@ Partial Module Module4
        hm_s1 <> 9)) Then
             Plus(621, "干合支刑格")
 
-        ElseIf xx = KANGOAITE(ko(1)) And wx > 0 And _
+        ElseIf DaiKo = KANGOAITE(ko(1)) And wx > 0 And _
            (s = 2 Or _
             (s > 6 And _
              s < 21 And _
              s <> 9)) Then
             Plus(622, "干合支刑格 ■大運")
 
-        ElseIf HM_ = KANGOAITE(ko(1)) And _
+        ElseIf NenKo = KANGOAITE(ko(1)) And _
                (r = 2 Or _
                 (r > 6 And _
                  r < 21 And _
@@ -1761,19 +1756,19 @@ Partial Module Module4
            HM2(1) + HM2(7) = 3 Then
             Plus(624, "子午双包格")
         ElseIf HM2(1) = 1 And HM2(7) = 1 And _
-               (lb_qd = 1 Or lb_qd = 7) Or _
-               (HM2(1) > 1 And lb_qd = 7) Or _
-               (HM2(7) > 1 And lb_qd = 1) Then
+               (DaiKp = 1 Or DaiKp = 7) Or _
+               (HM2(1) > 1 And DaiKp = 7) Or _
+               (HM2(7) > 1 And DaiKp = 1) Then
             Plus(625, "子午双包格 ■大運")
         ElseIf HM2(1) = 1 And HM2(7) = 1 And _
-               (HE_ = 1 Or HE_ = 7) Or _
-               (HM2(1) > 1 And HE_ = 7) Or _
-               (HM2(7) > 1 And HE_ = 1) Then
+               (NenKp = 1 Or NenKp = 7) Or _
+               (HM2(1) > 1 And NenKp = 7) Or _
+               (HM2(7) > 1 And NenKp = 1) Then
             Plus(626, "子午双包格 □年運")
         End If
 
         ' Str puts a space before each number, so " 1-" cannot match inside " 11-". The InStr
-        ' tests at 1809 depend on that space.
+        ' tests of 虎午奔巳格 depend on that space.
         ST1$ = Str(kp(1)) & "-" & Str(kp(2)) & "-" & Str(kp(3)) & "-"
 
         s = 0
@@ -1798,8 +1793,8 @@ Partial Module Module4
         End If
 
         If s = 1 Then
-            r = KK(kp(1), lb_qd)
-            s = KK(kp(1), HE_)
+            r = KK(kp(1), DaiKp)
+            s = KK(kp(1), NenKp)
 
             If wx > 0 And (mTUU(r) Or mGAI(r)) Then
                 Plus(627, "干支双連格 ■破格")
@@ -1815,16 +1810,16 @@ Partial Module Module4
             If kp(2) = 5 And kp(3) = 5 Then
                 Plus(630, "壬騎竜背格【三奇格】")
             ElseIf kp(2) = 5 Or kp(3) = 5 Then
-                If lb_qd = 5 Then
+                If DaiKp = 5 Then
                     Plus(631, "壬騎竜背格 ■三奇格")
-                ElseIf HE_ = 5 Then
+                ElseIf NenKp = 5 Then
                     Plus(632, "壬騎竜背格 □三奇格")
                 Else
                     Plus(633, "壬騎竜背格")
                 End If
-            ElseIf lb_qd = 5 Then
+            ElseIf DaiKp = 5 Then
                 Plus(634, "壬騎竜背格 ■大運")
-            ElseIf HE_ = 5 Then
+            ElseIf NenKp = 5 Then
                 Plus(635, "壬騎竜背格 □年運")
             End If
         End If
@@ -1832,9 +1827,9 @@ Partial Module Module4
         If kan(1) = 50 Or kan(1) = 38 Then
             If kp(2) = 6 Or kp(3) = 6 Then
                 Plus(636, "丑逢巳格")
-            ElseIf lb_qd = 6 Then
+            ElseIf DaiKp = 6 Then
                 Plus(637, "丑逢巳格 ■大運")
-            ElseIf HE_ = 6 Then
+            ElseIf NenKp = 6 Then
                 Plus(638, "丑逢巳格 □年運")
             End If
         End If
@@ -1911,9 +1906,9 @@ Partial Module Module4
     InStr(ST1$, " 6-") = 0 And InStr(ST1$, " 2-") > 0 And _
     InStr(ST1$, " 3-") > 0 Then
 
-            If GogSi(lb_qd) = 2 Then
+            If GogSi(DaiKp) = 2 Then
                 Plus(645, "虎午奔巳格 ■大運")
-            ElseIf GogSi(HE_) = 2 Then
+            ElseIf GogSi(NenKp) = 2 Then
                 Plus(646, "虎午奔巳格 □年運")
             Else
                 Plus(647, "虎午奔巳格")
@@ -1933,8 +1928,8 @@ Partial Module Module4
         HE2(kp(2)) = 1
         HE2(kp(3)) = 1
 
-        If wx > 0 Then HM2(lb_qd) = 1
-        HE2(HE_) = 1
+        If wx > 0 Then HM2(DaiKp) = 1
+        HE2(NenKp) = 1
 
         If HM2(0) = 1 And HM2(3) = 1 And HM2(6) = 1 And HM2(9) = 1 And wx > 0 Then
             Plus(655, "四生格 ■大運")
@@ -1942,13 +1937,13 @@ Partial Module Module4
             Plus(656, "四生格 □年運")
 
         ElseIf HM2(2) = 1 And HM2(5) = 1 And HM2(8) = 1 And HM2(11) = 1 Then
-            If HMKO <> 3 And HEKO <> 3 And seigokang <> 3 And GogKan(xx) <> 3 And wx > 0 Then
+            If HMKO <> 3 And HEKO <> 3 And seigokang <> 3 And GogKan(DaiKo) <> 3 And wx > 0 Then
                 Plus(657, "四貴格 ■大運")
             Else
                 Plus(658, "四鎮貴格 ■大運")
             End If
         ElseIf HE2(2) = 1 And HE2(5) = 1 And HE2(8) = 1 And HE2(11) = 1 Then
-            If HMKO <> 3 And HEKO <> 3 And seigokang <> 3 And GogKan(HM_) <> 3 Then
+            If HMKO <> 3 And HEKO <> 3 And seigokang <> 3 And GogKan(NenKo) <> 3 Then
                 Plus(659, "四貴格 □年運")
             Else
                 Plus(660, "四鎮貴格 □年運")
@@ -1989,9 +1984,9 @@ Partial Module Module4
            HEKU = 3 Or _
            K10(ko(1), ko(3)) = 7 And _
            seigosi = 3) Then
-            If wx > 0 And K10(ko(1), xx) = 7 And GogSi(lb_qd) = 3 Then
+            If wx > 0 And K10(ko(1), DaiKo) = 7 And GogSi(DaiKp) = 3 Then
                 Plus(649, "墓殺格 ■侠殺持丘格")
-            ElseIf K10(ko(1), HM_) = 7 And GogSi(HE_) = 3 Then
+            ElseIf K10(ko(1), NenKo) = 7 And GogSi(NenKp) = 3 Then
                 Plus(650, "墓殺格 □侠殺持丘格")
             Else
                 Plus(651, "墓殺格")
@@ -2000,9 +1995,9 @@ Partial Module Module4
 
         If t1 = 8 And K12(Zoukan(kp(1), ZoukanIchi(1)), kp(2)) = 11 Then
 
-            r = KK(kp(1), lb_qd)
+            r = KK(kp(1), DaiKp)
 
-            s = KK(kp(1), HE_)
+            s = KK(kp(1), NenKp)
 
             If (mGAI(r) Or mKEI(r) Or mTUU(r)) And wx > 0 Then
                 Plus(652, "白虎持旺格 ■破格")
@@ -2032,7 +2027,7 @@ Partial Module Module4
                     ZaiHit = 1
                 End If
 
-                If nz And xx = r Then SS1 = 1
+                If Zai_Dai And DaiKo = r Then SS1 = 1
 
             Next
 
@@ -2194,8 +2189,7 @@ Partial Module Module4
                 HMKUN = HMKUN + 1
                 Kaku_Kyokuz(HMKUN) = Ptm(i)
                 Kaku_Kyoku(HMKUN) = PtmNo(i)
-                Mojix$ = Mid(DCode, PtmNo(i) - 500, 1)
-                Moji$ = Mojix$
+                Moji$ = Mid(DCode, PtmNo(i) - 500, 1)
                 Select Case Moji$
                     Case "A"
                         TE1% = 10
@@ -2224,13 +2218,12 @@ Partial Module Module4
                     Case "M"
                         TE1% = 150
                     Case Else
-                        TE1% = CInt(Val(Mojix$))
+                        TE1% = CInt(Val(Moji$))
                 End Select
-                KKt = TE1%
                 ' A lower value ranks higher. Boundaries: below 2 Ａ++, below 5 Ａ+, below 10 Ａ,
                 ' below 30 Ｂ, below 110 Ｃ, else Ｄ. Example: "D" gives 20 and so Ｂ; "K" gives 110
                 ' and so Ｄ.
-                Select Case KKt
+                Select Case TE1%
                     Case Is < 2
                         Kaku_Kyokuz(HMKUN) = Ptm(i) & " Ａ++"
                     Case Is < 5
