@@ -1,5 +1,4 @@
 Partial Module Module4
-#Region "8-10"
     '神殺計算
     '神殺一覧
     Public Sub Yakusokuj()
@@ -7,7 +6,7 @@ Partial Module Module4
         ' with bitwise Or and tested against 0.
         Dim Hajimekino, Hajimekika, Hajimekiho, Hajimekisi, Hajimekigei As Integer
         Dim Setuki, Setuka, Setuho, Setusi, Setugei As Integer
-        Dim Gkdo, JYO_Sw, A_tmp, KangoNo As Integer
+        Dim Gkdo, JYO_Sw, Kyousei_Ari, KangoNo As Integer
         Dim Ki6, Ka6, Ho6, Si6, Gei6 As Integer
         Dim Kigo As Integer
         Dim tl(), tr() As Integer
@@ -16,9 +15,8 @@ Partial Module Module4
         Dim BoFlg As Boolean
         Dim Keko, S1, S2, S3, S4, S5, Ngo As Integer
         Dim SSA(,) As Integer
-        Dim KE, Nenkan, KangoSeiritu, SIG1, SIG2, SIG3, KSN12, KSN23, KSN13, Go, Pa As Integer
+        Dim KE, Nenkan, KSN12, KSN23, KSN13, Go, Pa As Integer
         Dim GSB As String
-        Dim DNo As Integer
         Dim ZKK, GKK As String
         Dim YY(5) As Integer
         Dim JYO(10) As Integer
@@ -29,7 +27,6 @@ Partial Module Module4
         Dim Kgo2(10) As Integer
         Dim Gato2(11) As Integer
         Dim Sa0, Sa4, Sa8, Sa3, Hit As Integer
-        DNo = 0
         ' Resets the module-level count and flags before this reading's patterns are added.
         Yakusoku_Count = 0 '神殺カウント=0
         Kango_Ari = False
@@ -60,18 +57,17 @@ Partial Module Module4
         S4 = J(4)
         S5 = J(5)
 
-        KSN12 = KK(kp(1), kp(2))    '年月
-        KSN23 = KK(kp(2), kp(3))    '月日
-        KSN13 = KK(kp(1), kp(3))    '年日
-        DNo = DNumbers  'データ1(大運)
+        KSN12 = KK(kp(1), kp(2))    '日月
+        KSN23 = KK(kp(2), kp(3))    '月年
+        KSN13 = KK(kp(1), kp(3))    '日年
         Datacheck = 0
         ' Datacheck is 1 only when a ten-year luck entry exists. DKo and DKp are still read at
-        ' index DNo when it is 0.
-        If DNo > 0 Then Datacheck = 1 'データがある？
-        DaiKan = DKo(DNo)       'データから十干取り出し
-        DaiSi = DKp(DNo)        'データから十二支取り出し
+        ' index DNumbers when it is 0.
+        If DNumbers > 0 Then Datacheck = 1 'データがある？
+        DaiKan = DKo(DNumbers)       'データから十干取り出し
+        DaiSi = DKp(DNumbers)        'データから十二支取り出し
 
-        '年干と大運干の関係
+        '日干と大運干の関係
         Kigo = K10(ko(1), DaiKan)
         If Kigo = 1 Or Kigo = 2 Then Hajimekino = -1    '木
         If Kigo = 3 Or Kigo = 4 Then Hajimekika = -1    '火
@@ -84,7 +80,7 @@ Partial Module Module4
         Go = Nenkansi Mod 10                '年の干支（旧暦)から干を抜く
         Pa = Nenkansi Mod 12                '年の干支（旧暦)から支を抜く
 
-        '年干と年運の関係
+        '日干と年運の関係
         Kigo = K10(ko(1), Go)
         If Kigo = 1 Or Kigo = 2 Then Setuki = -1    '木
         If Kigo = 3 Or Kigo = 4 Then Setuka = -1    '火
@@ -127,14 +123,14 @@ goso:
         Gjp = GogSi(kp(3))
 
         Ngo = GogKan(ko(1))
-        '年干の五行取得終
+        '日干の五行取得終
 
         ReDim tl(12), tr(12)
         ' Counts each branch over the three pillars, so a repeated branch gives 2 or 3.
         tl(kp(1)) += 1 : tl(kp(2)) += 1 : tl(kp(3)) += 1
         For Idx = 6 To 8
-            ' A_tmp becomes -1 when any of J(6) to J(8) is above 9.
-            If J(Idx) > 9 Then A_tmp = -1
+            ' Kyousei_Ari becomes -1 when any of J(6) to J(8) is above 9.
+            If J(Idx) > 9 Then Kyousei_Ari = -1
         Next
         For Idx = 1 To 5
             Kigo = J(Idx)
@@ -165,7 +161,7 @@ goso:
         ' positive.
         If k > 0 And m > 0 Then
             ' This is zero only when none of the flags is set.
-            If (A_tmp Or Ki6 Or Gei6) = 0 Then
+            If (Kyousei_Ari Or Ki6 Or Gei6) = 0 Then
                 ' The ten-year (■) check comes first, so the yearly (□) entry is added only when
                 ' the ten-year luck does not break the pattern.
                 If (Hajimekino Or Hajimekigei) <> 0 Then
@@ -192,7 +188,7 @@ goso:
             ' Gato2 is indexed by a branch from 0 to 11, and its result is passed where K10 takes
             ' a stem.
             If K10(ko(1), Gato2(kp(2))) = 7 Then
-                If (A_tmp Or Ki6 Or Ka6) = 0 Then
+                If (Kyousei_Ari Or Ki6 Or Ka6) = 0 Then
                     If (Hajimekino Or Hajimekika) <> 0 Then
                         Call Plus_d(506, "■従殺格(破)")
                     ElseIf (Setuki Or Setuka) <> 0 Then
@@ -200,7 +196,7 @@ goso:
                     End If
                 End If
             Else
-                If (A_tmp Or Ki6 Or Ka6) = 0 Then
+                If (Kyousei_Ari Or Ki6 Or Ka6) = 0 Then
                     If (Hajimekino Or Hajimekika) <> 0 Then
                         Call Plus_d(510, "■従官格(破)")
                     ElseIf (Setuki Or Setuka) <> 0 Then
@@ -223,7 +219,7 @@ goso:
         If Sigou_Ari Or Hankai_Ari Then Call CCo1(Gato, GKK, ZKK)
         Call CHEC2(k, m, n, GK, Gato, o, GKK, ZKK)
         If k > 0 And m > 0 Then
-            If (A_tmp Or Ki6 Or Si6 Or Gei6) = 0 Then
+            If (Kyousei_Ari Or Ki6 Or Si6 Or Gei6) = 0 Then
                 If (Hajimekino Or Hajimekisi Or Hajimekigei) <> 0 Then
                     Call Plus_d(514, "■従生格(破)")
                 ElseIf (Setuki Or Setusi Or Setugei) <> 0 Then
@@ -257,7 +253,7 @@ goso:
         End If
 
         If k > 0 And m > 0 Then
-            If (A_tmp Or Ki6 Or Gei6) = 0 Then
+            If (Kyousei_Ari Or Ki6 Or Gei6) = 0 Then
                 If (Hajimekino Or Hajimekigei) <> 0 Then
                     Call Plus_d(518, "■従生財格(破)")
                 ElseIf (Setuki Or Setugei) <> 0 Then
@@ -292,7 +288,7 @@ goso:
         End If
         If k > 0 And m > 0 Then
             If K10(ko(1), Gato2(kp(2))) = 7 Then '官殺
-                If (A_tmp Or Ki6 Or Ka6 Or Ho6) = 0 Then
+                If (Kyousei_Ari Or Ki6 Or Ka6 Or Ho6) = 0 Then
                     If (Hajimekino Or Hajimekika Or Hajimekiho) <> 0 Then
                         Call Plus_d(526, "■殺印相生格(破)")
                     ElseIf (Setuki Or Setuka Or Setuho) <> 0 Then
@@ -300,7 +296,7 @@ goso:
                     End If
                 End If
             Else
-                If (A_tmp Or Ki6 Or Ka6 Or Ho6) = 0 Then
+                If (Kyousei_Ari Or Ki6 Or Ka6 Or Ho6) = 0 Then
                     If (Hajimekino Or Hajimekika Or Hajimekiho) <> 0 Then
                         Call Plus_d(522, "■官印相生格(破)")
                     ElseIf (Setuki Or Setuka Or Setuho) <> 0 Then
@@ -453,13 +449,10 @@ NEXT_J_SSA:
         Kgo(S4) = 1
         Kgo(S5) = 1
 
-        ' Zouk is 0 when kan(1) is 11 or 12, or when the month or day branch equals either Kubou
+        ' Zouk is 0 when kan(1) is 11 or 12, or when the month or year branch equals either Kubou
         ' entry.
         Zouk = 1 : If kan(1) = 11 Or kan(1) = 12 Or Kubou(0) = kp(2) Or Kubou(0) = kp(3) Or Kubou(1) = kp(2) Or Kubou(1) = kp(3) Then Zouk = 0
 
-        SIG1 = kp(1)
-        SIG2 = kp(2)
-        SIG3 = kp(3)
 
         Select Case S1
             Case 3
@@ -484,7 +477,7 @@ NEXT_J_SSA:
 
                 If Zouk = 0 Then Kawari = 0
 
-                If mHAKAI(KSN12) Or mHAKAI(KSN23) Or mGETSI(SIG1, SIG2, SIG3) = 0 Then Kawari = 0
+                If mHAKAI(KSN12) Or mHAKAI(KSN23) Or mGETSI(kp(1), kp(2), kp(3)) = 0 Then Kawari = 0
                 If Kigo = 1 And Datacheck > 0 And (K10(ko(1), DaiKan) = 7 Or K10(ko(1), DaiKan) = 8) Then Keko = 1
                 ' Without any 1 or 2 in J(2) to J(5), nothing further is checked.
                 If Kawari = 1 And Kigo = 0 Then Exit Select
@@ -503,7 +496,7 @@ NEXT_J_SSA:
                 Next
                 If Zouk = 0 Then Kawari = 0
 
-                If mHAKAI(KSN12) Or mHAKAI(KSN23) Or mGETSI(SIG1, SIG2, SIG3) = 0 Then Kawari = 0
+                If mHAKAI(KSN12) Or mHAKAI(KSN23) Or mGETSI(kp(1), kp(2), kp(3)) = 0 Then Kawari = 0
                 If Kigo = 1 And Datacheck > 0 And (K10(ko(1), DaiKan) = 7 Or K10(ko(1), DaiKan) = 8) Then Keko = 1
                 If Kawari = 1 And Kigo = 0 Then Exit Select
                 If Kawari = 1 And Keko = 1 Then Call Plus_d(570, "■正気財星格")
@@ -657,7 +650,7 @@ NEXT_J_SSA:
             Chk2 = 0
             If Pa = 3 Or Pa = 6 Or Pa = 0 Then Chk2 = -1
 
-            If ko(1) = 5 Then                           '十干 5:己
+            If ko(1) = 5 Then                           '十干 5:戊
                 ' Datacheck is 1 or 0 and the bracket gives -1 or 0, so this bitwise And is
                 ' nonzero only when luck data exists and one of the listed conditions holds; e.g.
                 ' 1 And -1 = 1.
@@ -669,7 +662,7 @@ NEXT_J_SSA:
                     GoTo NEXT_a63
                 End If
 
-            ElseIf ko(1) = 0 Then                       '十干 0:甲
+            ElseIf ko(1) = 0 Then                       '十干 0:癸
 
                 If Datacheck And (Chk1 Or DaiKan = 3 Or DaiKan = 4 Or DaiKan = 5 Or DaiKan = 6) Then
                     Call Plus_d(617, "■専印合禄格(破)")
@@ -684,9 +677,9 @@ NEXT_J_SSA:
 NEXT_a63:
         '干合支刑格
         Kigo = KK(kp(1), Pa)
-        Keko = KK(kp(1), DaiSi)      '時支
+        Keko = KK(kp(1), DaiSi)      '大運支
 
-        ' When the month or day stem pairs with the year stem under these branch relations, the
+        ' When the month or year stem pairs with the day stem under these branch relations, the
         ' empty branches end the chain and nothing is added.
         If ko(2) = KANGOAITE(ko(1)) And (KSN12 = 2 Or KSN12 > 6 And KSN12 < 21 And Not (KSN12 = 9)) Then
         ElseIf ko(3) = KANGOAITE(ko(1)) And (KSN13 = 2 Or KSN13 > 6 And KSN13 < 21 And Not (KSN13 = 9)) Then
@@ -727,7 +720,7 @@ NEXT_a63:
         End If
         '壬騎竜背格
         If kan(1) = 29 Then
-            ' When both the month and day branches are 5, nothing is added.
+            ' When both the month and year branches are 5, nothing is added.
             If kp(2) = 5 And kp(3) = 5 Then
             ElseIf kp(2) = 5 Or kp(3) = 5 Then
                 If DaiSi = 5 Then
@@ -833,5 +826,4 @@ NEXT_a63:
         Exit Sub
 
     End Sub
-#End Region
 End Module

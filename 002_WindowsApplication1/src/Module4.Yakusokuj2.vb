@@ -1,6 +1,6 @@
 Partial Module Module4
     Public Sub Yakusokuj2()
-        ' Integer locals start at 0 in VB. The group flags set before 329 are only ever set to -1,
+        ' Integer locals start at 0 in VB. The group flags set at the top are only ever set to -1,
         ' so a test such as (ax Or bb) <> 0 is true when either group was found.
         Dim x, y, n, z, aa, ab, ac, ad, ae, aq, ax, ay, az, ba, bb, c As Integer
         Dim w, w2, t, u, v, o, p, q, r, s, m2, u1, v1 As Integer
@@ -11,12 +11,10 @@ Partial Module Module4
         Dim bt1 As Boolean
         Dim be As String
         Dim j8S, j8t As String
-        Dim DNo As Integer
         Dim w13(), w14() As Integer
         Dim j7(5) As Integer
         Dim w9(10), w12(12), w11(12) As Integer
         Dim bn(11) As Integer
-        DNo = 0
         Yakusoku_Count = 0
         Kango_Ari = False
         Sigou_Ari = False
@@ -47,13 +45,11 @@ Partial Module Module4
         bg = KK(kp(1), kp(2))
         bh = KK(kp(2), kp(3))
         bi = KK(kp(1), kp(3))
-        DNo = DNumbers
         t = 0
-        ' t marks that a luck period exists. The luck-based steps at 340 and 398 run only when t >
-        ' 0.
-        If DNo > 0 Then t = 1
-        u = DKo(DNo) '大運支
-        v = DKp(DNo) '大運干
+        ' t marks that a luck period exists. The luck-based steps below run only when t > 0.
+        If DNumbers > 0 Then t = 1
+        u = DKo(DNumbers) '大運干
+        v = DKp(DNumbers) '大運支
         '空亡根（ここから）
         w = K10(ko(1), u)     ' 干カウント（通変から取得する）
         If w = 1 Or w = 2 Then o = -1 '比肩・劫財
@@ -89,11 +85,11 @@ Partial Module Module4
             For x = 2 To 3
                 If y <> x Then
                     w10CC = KK(kp(y), kp(x))
-                    ' KK codes 1, 9, 10 and 19 count as 合, and 3 counts as 破. Either one later
+                    ' KK codes 1, 9, 10 and 19 count as 合, and 3 counts as 半会. Either one later
                     ' enables CCo1 before each CHEC2.
                     If w10CC = 1 Or w10CC = 9 Or w10CC = 10 Or w10CC = 19 Then '合
                         Sigou_Ari = True
-                    ElseIf w10CC = 3 Then '破
+                    ElseIf w10CC = 3 Then '半会
                         Hankai_Ari = True
                     End If
                     If ko(y) = KANGOAITE(ko(x)) Then '干合
@@ -112,7 +108,7 @@ Partial Module Module4
         ReDim w13(12)
         ReDim w14(12)
         ' These are counts, not flags: a branch that appears in two pillars gives 2. The sum-to-3
-        ' tests in the loop at 254 rely on that.
+        ' tests in the loop below rely on that.
         w13(kp(1)) += 1
         w13(kp(2)) += 1
         w13(kp(3)) += 1
@@ -319,7 +315,7 @@ Partial Module Module4
         End If
 
         ' These checks run whatever was found above and overwrite w10CC and n1. The 通関 tests at
-        ' 311 and 313 run last and so take precedence.
+        ' the end run last and so take precedence.
         If w13(2) + w13(5) + w13(8) + w13(11) = 3 Then
             w10CC = 3 : n1 = 1
         ElseIf w13(4) > 0 And w13(11) > 0 And w13(1) + w13(3) + w13(6) + w13(7) + w13(9) + w13(10) + w13(0) = 0 Then
@@ -428,14 +424,14 @@ Partial Module Module4
         ' branch instead.
         w14(kp(1)) = 1 : w14(kp(2)) = 1 : w14(kp(3)) = 1
         If t > 0 Then w13(v) = 1
-        w14(bd) = 1 '修正済
+        w14(bd) = 1
 
         '六甲趨旺ここから
         If ko(1) Mod 2 = 0 Then
             If Sango_No = 3 Then
                 If bd = 3 And ko(1) = 8 Then
                     ' ko(1) is even in this block, so ko(1) / 2 is a whole number. Stems 0 to 8
-                    ' give 0 to 4, so 410 uses codes 588 to 592.
+                    ' give 0 to 4, so the □ entry below uses codes 588 to 592.
                     Plus_d(577, "□福徳秀気格―陰" & Gogyo(ko(1) / 2) & "格(天乙貴人)")
                 ElseIf ko(1) = 0 And kp(2) = 6 Then
                 End If
@@ -449,7 +445,7 @@ Partial Module Module4
 
         ReDim w13(12)
         '六甲印徳格ここから
-        w13(kp(1)) += 1 : w13(kp(2)) += 1 : w13(kp(3)) += 1 '修正済
+        w13(kp(1)) += 1 : w13(kp(2)) += 1 : w13(kp(3)) += 1
         ' The block is skipped when all three branches are 0. Otherwise the luck value v is
         ' counted before the test for exactly two 0s.
         If ko(1) = 1 AndAlso w13(0) <> 3 Then
@@ -552,8 +548,8 @@ Partial Module Module4
         w2 = KK(kp(1), v)
         ' A qualifying 干合 with ko(2) or ko(3) ends the chain with no entry. 623 is added only for
         ' the pairing with bc, and only when neither of those applies.
-        If ko(2) = KANGOAITE(ko(1)) And (bg = 2 Or (bg > 6 And bg < 21 And bg <> 9)) Then '年日
-        ElseIf ko(3) = KANGOAITE(ko(1)) And (bi = 2 Or (bi > 6 And bi < 21 And bi <> 9)) Then '月日
+        If ko(2) = KANGOAITE(ko(1)) And (bg = 2 Or (bg > 6 And bg < 21 And bg <> 9)) Then '月日
+        ElseIf ko(3) = KANGOAITE(ko(1)) And (bi = 2 Or (bi > 6 And bi < 21 And bi <> 9)) Then '年日
         ElseIf bc = KANGOAITE(ko(1)) And (w = 2 Or (w > 6 And w < 21 And w <> 9)) Then
             Plus_d(623, "□干合支刑格")
         End If
