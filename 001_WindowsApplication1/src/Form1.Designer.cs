@@ -162,8 +162,8 @@ namespace WindowsApplication1
         private TextBox _TextBox1;
 
         private DateTime myDate;
-        private string H1;
-        private string H2;
+        private string DayText;
+        private string HourText;
         private void Button1_Click(object sender, EventArgs e)
         {
             string CurDir;
@@ -173,24 +173,18 @@ namespace WindowsApplication1
                 Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\\SYSANOR15");
                 try
                 {
-                    var sw7 = new System.IO.StreamWriter(CurDir + @"\Setei\Setei0.txt", false, System.Text.Encoding.GetEncoding("Shift-JIS"));
-                    sw7.WriteLine(@"SETUP=0");
-                    sw7.Close();
+                    var sw = new System.IO.StreamWriter(CurDir + @"\Setei\Setei0.txt", false, System.Text.Encoding.GetEncoding("Shift-JIS"));
+                    sw.WriteLine(@"SETUP=0");
+                    sw.Close();
                 }
                 catch (Exception ex)
                 {
-                    ProjectData.SetProjectError(ex);
-                    var wasex = ex;
-                    MessageBox.Show(wasex.Message);
-                    ProjectData.ClearProjectError();
+                    MessageBox.Show(ex.Message);
                 }
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var wasex = ex;
-                MessageBox.Show(wasex.Message);
-                ProjectData.ClearProjectError();
+                MessageBox.Show(ex.Message);
             }
 
             try
@@ -201,10 +195,7 @@ namespace WindowsApplication1
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var wasex = ex;
-                MessageBox.Show(wasex.Message);
-                ProjectData.ClearProjectError();
+                MessageBox.Show(ex.Message);
             }
 
             try
@@ -213,10 +204,7 @@ namespace WindowsApplication1
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var wasex = ex;
-                MessageBox.Show(wasex.Message);
-                ProjectData.ClearProjectError();
+                MessageBox.Show(ex.Message);
             }
         }
 
@@ -224,10 +212,10 @@ namespace WindowsApplication1
         {
             int USER_ID = 0;
             myDate = DateAndTime.Now;
-            H1 = Conversions.ToString(DateAndTime.Day(myDate));
-            H2 = Conversions.ToString(DateAndTime.Hour(myDate));
-            H1 = Strings.Right("0" + H1, 2);
-            H2 = Strings.Right("0" + H2, 2);
+            DayText = Conversions.ToString(DateAndTime.Day(myDate));
+            HourText = Conversions.ToString(DateAndTime.Hour(myDate));
+            DayText = Strings.Right("0" + DayText, 2);
+            HourText = Strings.Right("0" + HourText, 2);
 
             try
             {
@@ -243,19 +231,16 @@ namespace WindowsApplication1
                     regkey.Close();
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(ex);
-                var wasex = ex;
-                ProjectData.ClearProjectError();
             }
 
-            this.Text = "SanmeiPro4-S " + Strings.Right("0" + H2, 2) + Strings.Right("0" + H1, 2) + " " + Conversions.ToString(USER_ID);
+            this.Text = "SanmeiPro4-S " + HourText + DayText + " " + Conversions.ToString(USER_ID);
         }
 
         private void TextBox1_TextChanged(object sender, EventArgs e)
         {
-            if (Operators.CompareString(TextBox1.Text, Conversions.ToString(Conversions.ToString(Conversions.ToString(H2) + "260219") + Conversions.ToString(H1)), false) == 0)
+            if (TextBox1.Text == HourText + "260219" + DayText)
             {
                 Button1.Enabled = true;
             }
