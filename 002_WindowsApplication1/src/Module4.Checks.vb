@@ -15,8 +15,8 @@ Partial Module Module4
     End Sub
 
     ' Adds the stem and branch strengths that the CHEC calls found to the formation just recorded.
-    Public Sub PlusSub(ByVal LifeOK_hm As Integer, ByVal GakeM As Integer)
-        Ptm(Yakusoku_Count) = Ptm(Yakusoku_Count) & "（干" & LifeOK_hm & "・支" & GakeM & "）"
+    Public Sub PlusSub(ByVal StemStrength As Integer, ByVal BranchStrength As Integer)
+        Ptm(Yakusoku_Count) = Ptm(Yakusoku_Count) & "（干" & StemStrength & "・支" & BranchStrength & "）"
     End Sub
 
     ' An element number brought into 1 to 5: 6 gives 1, 0 gives 5 and -2 gives 3.
@@ -72,48 +72,48 @@ Partial Module Module4
     End Function
 
     ''' <summary>
-    ''' The stems' test: LifeOK_hm is the number of stems of the element that offset steps back from
-    ''' the day's (offset 0 is the day's own), or 0 when the month or the year stem is of another.
+    ''' The stems' test: StemStrength is the number of stems of the element that offset steps back
+    ''' from the day's (offset 0 is the day's own), or 0 when the month or the year stem is of another.
     ''' With Seiri_type 1 the day's 干合 is read first and sets KangoYakusoku_Seiritu.
     ''' </summary>
-    Public Sub CHEC1(ByRef LifeOK_hm As Integer, ByVal offset As Integer, ByVal Seiri_type As Integer)
+    Public Sub CHEC1(ByRef StemStrength As Integer, ByVal offset As Integer, ByVal Seiri_type As Integer)
         Dim e As Integer = Gog5(DayGog(Seiri_type) - offset)
-        LifeOK_hm = StemHits(e, e, Seiri_type = 1 And KangoYakusoku_Seiritu)
+        StemStrength = StemHits(e, e, Seiri_type = 1 And KangoYakusoku_Seiritu)
     End Sub
 
     ''' <summary>
-    ''' The branches' test for element code_he: GakeM is the number of branches that carry it (a
-    ''' 支合 or 半会 that CCo1 put in JUSH1$ or JUSH2$ counts), 0 when a branch carries another
+    ''' The branches' test for element code_he: BranchStrength is the number of branches that carry
+    ''' it (a 支合 or 半会 that CCo1 put in JUSH1$ or JUSH2$ counts), 0 when a branch carries another
     ''' element than the one he steps back from the day's, except one branch of the one gake steps
-    ''' back. The hidden stems in force of code_he add to a stem strength LifeOK_hm already found.
+    ''' back. The hidden stems in force of code_he add to a StemStrength already found.
     ''' </summary>
-    Public Sub CHEC2(ByRef LifeOK_hm As Integer, ByRef GakeM As Integer, ByVal hm As Integer, ByVal he As Integer, _
+    Public Sub CHEC2(ByRef StemStrength As Integer, ByRef BranchStrength As Integer, ByVal hm As Integer, ByVal he As Integer, _
                      ByVal code_he As Integer, ByVal gake As Integer, ByVal JUSH1$, ByVal JUSH2$)
         Dim d As Integer = Gog5(code_he + hm)
         Dim other, cliff, i As Integer
         If he <> 0 Then other = Gog5(d - he)
         If gake <> 0 Then cliff = Gog5(d - gake)
-        GakeM = BranchHits(code_he, other, cliff, JUSH1$ & JUSH2$)
-        If LifeOK_hm > 0 Then
+        BranchStrength = BranchHits(code_he, other, cliff, JUSH1$ & JUSH2$)
+        If StemStrength > 0 Then
             For i = 1 To 3
-                If GogKan(Zoukan(kp(i), ZoukanIchi(i))) = code_he Then LifeOK_hm = LifeOK_hm + 1
+                If GogKan(Zoukan(kp(i), ZoukanIchi(i))) = code_he Then StemStrength = StemStrength + 1
             Next
         End If
     End Sub
 
     ''' <summary>
-    ''' Two elements at once, the ones hm and he step back from the day's: LifeOK_hm counts the stems
-    ''' when the month and year stems carry the two, not one of them alone, and no third, else 0;
-    ''' GakeM counts the branches of the first while the others carry the second.
+    ''' Two elements at once, the ones hm and he step back from the day's: StemStrength counts the
+    ''' stems when the month and year stems carry the two, not one of them alone, and no third, else 0;
+    ''' BranchStrength counts the branches of the first while the others carry the second.
     ''' </summary>
-    Public Sub CHEC3(ByRef LifeOK_hm As Integer, ByRef GakeM As Integer, ByVal hm As Integer, ByVal he As Integer, ByVal Seiri_type As Integer)
+    Public Sub CHEC3(ByRef StemStrength As Integer, ByRef BranchStrength As Integer, ByVal hm As Integer, ByVal he As Integer, ByVal Seiri_type As Integer)
         Dim d As Integer = DayGog(Seiri_type)
         Dim Kango As Boolean = Seiri_type = 1 And KangoYakusoku_Seiritu
         Dim e1 As Integer = Gog5(d - hm)
         Dim e2 As Integer = Gog5(d - he)
-        LifeOK_hm = 0
-        If StemHits(e1, e1, Kango) = 0 And StemHits(e2, e2, Kango) = 0 Then LifeOK_hm = StemHits(e1, e2, Kango)
-        GakeM = BranchHits(e1, e2, 0, "")
+        StemStrength = 0
+        If StemHits(e1, e1, Kango) = 0 And StemHits(e2, e2, Kango) = 0 Then StemStrength = StemHits(e1, e2, Kango)
+        BranchStrength = BranchHits(e1, e2, 0, "")
     End Sub
 
     ''' <summary>

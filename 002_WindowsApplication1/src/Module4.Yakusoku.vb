@@ -7,8 +7,8 @@ Partial Module Module4
     ''' </summary>
     Public Sub Yakusoku()
 
-        Dim LifeOK_hm As Integer
-        Dim GakeM As Integer
+        Dim StemStrength As Integer
+        Dim BranchStrength As Integer
 
         Dim i, r, s, i2, wx, DaiKo, DaiKp As Integer
 
@@ -461,8 +461,8 @@ Partial Module Module4
         Loop
 
 
-        LifeOK_hm = 0
-        GakeM = 0
+        StemStrength = 0
+        BranchStrength = 0
         If HMKO2 < 4 Then
             Step_hm = -2
         Else
@@ -481,14 +481,14 @@ Partial Module Module4
         Seiri_type = 0
         ' Each formation block follows the same order: set the Step_* and Code_he inputs, call CHEC1,
         ' call CCo1 only when a branch union or half union exists, then call CHEC2. The result
-        ' test reads LifeOK_hm and GakeM as those calls leave them.
-        CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+        ' test reads StemStrength and BranchStrength as those calls leave them.
+        CHEC1(StemStrength, Step_hm, Seiri_type)
         JUSH1$ = "" : JUSH2$ = ""
 
         If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
-        CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
+        CHEC2(StemStrength, BranchStrength, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
-        If LifeOK_hm > 0 And GakeM > 0 Then
+        If StemStrength > 0 And BranchStrength > 0 Then
             ' The break tiers are ordered natal stars first (【破格】), then the decade cycle (■,
             ' the _Dai flags), then the year cycle (□, the _Nen flags). Only the first tier
             ' that matches is recorded.
@@ -501,7 +501,7 @@ Partial Module Module4
             Else
                 Plus(504, "従財格")
             End If
-            PlusSub(LifeOK_hm, GakeM)
+            PlusSub(StemStrength, BranchStrength)
         End If
 
         If HMKO2 < 3 Then
@@ -514,11 +514,11 @@ Partial Module Module4
         If Code_he > 5 Then Code_he = Code_he - 5
 
         Seiri_type = 0
-        CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+        CHEC1(StemStrength, Step_hm, Seiri_type)
         If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
-        CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
+        CHEC2(StemStrength, BranchStrength, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
-        If LifeOK_hm > 0 And GakeM > 0 Then
+        If StemStrength > 0 And BranchStrength > 0 Then
             ' J6 maps the month branch to a stem. A relation of 7 from the day stem picks the 殺
             ' wording over the 官 wording.
             If K10(ko(1), J6(kp(2))) = 7 Then
@@ -542,7 +542,7 @@ Partial Module Module4
                     Plus(512, "従官格")
                 End If
             End If
-            PlusSub(LifeOK_hm, GakeM)
+            PlusSub(StemStrength, BranchStrength)
         End If
 
         If HMKO2 < 5 Then
@@ -555,11 +555,11 @@ Partial Module Module4
         If Code_he > 5 Then Code_he = Code_he - 5
 
         Seiri_type = 0
-        CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+        CHEC1(StemStrength, Step_hm, Seiri_type)
         If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
-        CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
+        CHEC2(StemStrength, BranchStrength, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
-        If LifeOK_hm > 0 And GakeM > 0 Then
+        If StemStrength > 0 And BranchStrength > 0 Then
             If Kyousei_Ari Or Hikou_Ari Or Kan_Ari Or In_Ari Then
                 Plus(513, "従生格【破格】")
             ElseIf Hikou_Dai Or Kan_Dai Or In_Dai Then
@@ -569,7 +569,7 @@ Partial Module Module4
             Else
                 Plus(516, "従生格")
             End If
-            PlusSub(LifeOK_hm, GakeM)
+            PlusSub(StemStrength, BranchStrength)
         End If
 
 
@@ -588,7 +588,7 @@ Partial Module Module4
 
 
         Seiri_type = 0
-        CHEC3(LifeOK_hm, GakeM, Step_hm, Step_he, Seiri_type)
+        CHEC3(StemStrength, BranchStrength, Step_hm, Step_he, Seiri_type)
 
         Code_he = HMKO2 + 2
         If Code_he > 5 Then Code_he = Code_he - 5
@@ -596,14 +596,14 @@ Partial Module Module4
         If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
 
         Step_he = 0
-        CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
+        CHEC2(StemStrength, BranchStrength, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
         ' This is a second attempt with Step_gake = -1, and it runs only if the first
         ' pass left either result at zero.
-        If LifeOK_hm = 0 Or GakeM = 0 Then
+        If StemStrength = 0 Or BranchStrength = 0 Then
             Step_gake = -1
             Seiri_type = 0
-            CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+            CHEC1(StemStrength, Step_hm, Seiri_type)
             If HMKO2 > 4 Then
                 Step_he = 4
             Else
@@ -611,11 +611,11 @@ Partial Module Module4
             End If
             If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
 
-            CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
+            CHEC2(StemStrength, BranchStrength, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
         End If
 
-        If LifeOK_hm > 0 And GakeM > 0 Then
+        If StemStrength > 0 And BranchStrength > 0 Then
             If Kyousei_Ari Or Hikou_Ari Or In_Ari Then
                 Plus(517, "従生財格【破格】")
             ElseIf Hikou_Dai Or In_Dai Then
@@ -625,7 +625,7 @@ Partial Module Module4
             Else
                 Plus(520, "従生財格")
             End If
-            PlusSub(LifeOK_hm, GakeM)
+            PlusSub(StemStrength, BranchStrength)
         End If
 
         If HMKO2 < 3 Then
@@ -641,7 +641,7 @@ Partial Module Module4
         End If
 
         Seiri_type = 0
-        CHEC3(LifeOK_hm, GakeM, Step_hm, Step_he, Seiri_type)
+        CHEC3(StemStrength, BranchStrength, Step_hm, Step_he, Seiri_type)
 
         Code_he = HMKO2 + 3
         If Code_he > 5 Then Code_he = Code_he - 5
@@ -650,9 +650,9 @@ Partial Module Module4
 
         Step_he = 0
         ' CHEC2 runs here only if CHEC1 succeeded. The retry below covers the other case.
-        If LifeOK_hm > 0 Then CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
+        If StemStrength > 0 Then CHEC2(StemStrength, BranchStrength, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
-        If LifeOK_hm = 0 Or GakeM = 0 Then
+        If StemStrength = 0 Or BranchStrength = 0 Then
             If HMKO2 < 2 Then
                 Step_he = -4
             Else
@@ -661,14 +661,14 @@ Partial Module Module4
 
             Step_gake = 1
             Seiri_type = 0
-            CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+            CHEC1(StemStrength, Step_hm, Seiri_type)
             If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
 
-            CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
+            CHEC2(StemStrength, BranchStrength, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
 
         End If
-        If LifeOK_hm > 0 And GakeM > 0 Then
+        If StemStrength > 0 And BranchStrength > 0 Then
             If K10(ko(1), J6(kp(2))) = 7 Then
                 If Kyousei_Ari Or Hikou_Ari Or Shokushou_Ari Or Zai_Ari Then
                     Plus(525, "殺印相生格【破格】")
@@ -690,7 +690,7 @@ Partial Module Module4
                     Plus(524, "官印相生格")
                 End If
             End If
-            PlusSub(LifeOK_hm, GakeM)
+            PlusSub(StemStrength, BranchStrength)
         End If
 
 
@@ -699,7 +699,7 @@ Partial Module Module4
         Code_he = HMKO2
         Step_gake = 0
         Seiri_type = 1
-        CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+        CHEC1(StemStrength, Step_hm, Seiri_type)
         ' When a stem union has formed, the formation is judged on the transformed element instead
         ' of the day stem's own element.
         If KangoYakusoku_Seiritu = True Then
@@ -707,18 +707,18 @@ Partial Module Module4
             Code_he = HMKO2
         End If
         If Sigou_Ari = True Or Hankai_Ari = True Then CCo1(Code_he, JUSH1$, JUSH2$)
-        CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
+        CHEC2(StemStrength, BranchStrength, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
         ' A matching directional trio (Sani_No) counts as full strength 4 even when CHEC2 gave
         ' nothing. TT4 maps Sani_No 1–4 to an element number.
-        If GakeM = 0 And TT4(Sani_No) = HMKO2 Then GakeM = 4
-        If LifeOK_hm > 0 And GakeM > 0 Then
+        If BranchStrength = 0 And TT4(Sani_No) = HMKO2 Then BranchStrength = 4
+        If StemStrength > 0 And BranchStrength > 0 Then
             ' Element 1–5 gives codes 529–533. HMKON is set nonzero so the stem-only and
             ' branch-only one-element checks below are skipped.
             Plus(HMKO2 + 528, Gogyo(HMKO2) & "性一気格")
-            PlusSub(LifeOK_hm, GakeM)
+            PlusSub(StemStrength, BranchStrength)
             HMKON = HMKO2
-            HMKUN = GakeM
+            HMKUN = BranchStrength
 
         Else
 
@@ -745,7 +745,7 @@ Partial Module Module4
                 Step_he = LifeTbl(i)
 
                 Seiri_type = 1
-                CHEC3(LifeOK_hm, GakeM, Step_hm, Step_he, Seiri_type)
+                CHEC3(StemStrength, BranchStrength, Step_hm, Step_he, Seiri_type)
 
                 If KangoYakusoku_Seiritu = True Then
                     HMKO2 = GogKan(KANGOGO(ko(1)))
@@ -766,17 +766,17 @@ Partial Module Module4
                 Step_he = 0
                 Step_gake = 0
 
-                CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
+                CHEC2(StemStrength, BranchStrength, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
-                If GakeM = 0 Then
+                If BranchStrength = 0 Then
                     If HMKO2 = 1 And Sango_No = 1 Then
-                        GakeM = 3
+                        BranchStrength = 3
                     ElseIf HMKO2 = 2 And Sango_No = 4 Then
-                        GakeM = 3
+                        BranchStrength = 3
                     ElseIf HMKO2 = 4 And Sango_No = 3 Then
-                        GakeM = 3
+                        BranchStrength = 3
                     ElseIf HMKO2 = 5 And Sango_No = 2 Then
-                        GakeM = 3
+                        BranchStrength = 3
                     End If
                 End If
 
@@ -794,7 +794,7 @@ Partial Module Module4
                 LifeTbl(4) = 2
                 If HMKO2 < 3 Then LifeTbl(4) = -3
 
-                If LifeOK_hm > 0 And GakeM > 0 Then
+                If StemStrength > 0 And BranchStrength > 0 Then
                     If KangoYakusoku_Seiritu = True Then
                         HMKO2 = GogKan(KANGOGO(ko(1)))
                     End If
@@ -803,7 +803,7 @@ Partial Module Module4
 
 
                 Seiri_type = 1
-                CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+                CHEC1(StemStrength, Step_hm, Seiri_type)
 
                 If KangoYakusoku_Seiritu = True Then
                     HMKO2 = GogKan(KANGOGO(ko(1)))
@@ -822,9 +822,9 @@ Partial Module Module4
 
                 Step_he = LifeTbl(i)
                 Step_gake = LifeTbl(i + 4)
-                CHEC2(LifeOK_hm, GakeM, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
+                CHEC2(StemStrength, BranchStrength, Step_hm, Step_he, Code_he, Step_gake, JUSH1$, JUSH2$)
 
-                If LifeOK_hm > 0 And GakeM > 0 Then Exit For
+                If StemStrength > 0 And BranchStrength > 0 Then Exit For
 
             Next i
 
@@ -833,17 +833,17 @@ Partial Module Module4
         ' the loop.
         HMKO2 = HMKO
         Step_hm = 0
-        LifeOK_hm = 0
-        GakeM = 0
+        StemStrength = 0
+        BranchStrength = 0
 
         Seiri_type = 1
-        CHEC1(LifeOK_hm, Step_hm, Seiri_type)
+        CHEC1(StemStrength, Step_hm, Seiri_type)
 
-        If LifeOK_hm > 0 And HMKON = 0 Then
+        If StemStrength > 0 And HMKON = 0 Then
             If KangoYakusoku_Seiritu = True Then HMKO2 = GogKan(KANGOGO(ko(1)))
             ' Element 1–5 gives codes 534–538.
             Plus(HMKO2 + 533, Gogyo(HMKO2) & "性天干一気格")
-            PlusSub(LifeOK_hm, 1)
+            PlusSub(StemStrength, 1)
 
         End If
 
@@ -868,8 +868,8 @@ Partial Module Module4
         HE1(5, 2) = 0
 
         Junkai_Yomi = 0
-        GakeM = 0
-        LifeOK_hm = 0
+        BranchStrength = 0
+        StemStrength = 0
 
         ' Each i covers one three-branch group spaced four apart, with SE3 as an extra member. i =
         ' 0 gives 0, 4, 8 plus 3; i = 3 gives 9, 1, 5 plus 0. The first group that matches wins.
@@ -885,17 +885,17 @@ Partial Module Module4
             If (HM(SE0) > 0 And HM(SE1) > 0 And HM(SE0) + HM(SE1) = 3) Or _
                (HM(SE0) = 1 And HM(SE1) = 1 And HM(SE3) = 1) Then
                 Junkai_Yomi = i + 1
-                GakeM = 3
+                BranchStrength = 3
                 Exit For
             ElseIf (HM(SE0) > 0 And HM(SE2) > 0 And HM(SE0) + HM(SE2) = 3) Or _
                (HM(SE0) = 1 And HM(SE2) = 1 And HM(SE3) = 1) Then
                 Junkai_Yomi = i + 1
-                GakeM = 3
+                BranchStrength = 3
                 Exit For
             ElseIf (HM(SE1) > 0 And HM(SE2) > 0 And HM(SE1) + HM(SE2) = 3) Or _
                (HM(SE1) = 1 And HM(SE2) = 1 And HM(SE3) = 1) Then
                 Junkai_Yomi = i + 1
-                GakeM = 3
+                BranchStrength = 3
                 Exit For
             End If
         Next
@@ -909,31 +909,31 @@ Partial Module Module4
         Select Case Sango_No
             Case 2
                 Junkai_Yomi = 5
-                GakeM = 3
+                BranchStrength = 3
             Case 3
                 Junkai_Yomi = 4
-                GakeM = 3
+                BranchStrength = 3
             Case 4
                 Junkai_Yomi = 2
-                GakeM = 3
+                BranchStrength = 3
             Case 1
                 Junkai_Yomi = 1
-                GakeM = 3
+                BranchStrength = 3
         End Select
 
         Select Case Sani_No
             Case 1
                 Junkai_Yomi = 5
-                GakeM = 4
+                BranchStrength = 4
             Case 2
                 Junkai_Yomi = 1
-                GakeM = 4
+                BranchStrength = 4
             Case 3
                 Junkai_Yomi = 2
-                GakeM = 4
+                BranchStrength = 4
             Case 4
                 Junkai_Yomi = 4
-                GakeM = 4
+                BranchStrength = 4
         End Select
 
         ' HE1 has rows for elements 1, 2, 4 and 5 only. Row 3 is never filled, so it is skipped.
@@ -941,12 +941,12 @@ Partial Module Module4
             For i = 1 To 5
                 If i <> 3 Then
                     If HM(HE1(i, 1)) + HM(HE1(i, 2)) = 3 Then
-                        GakeM = 1
+                        BranchStrength = 1
                         Junkai_Yomi = i
 
                     ElseIf (HM(HE1(i, 1)) > 0 And HM(HE1(i, 0)) + HM(HE1(i, 1)) = 3) Or _
                         (HM(HE1(i, 0)) = 1 And HM(HE1(i, 1)) = 1 And HM(HE1(i, 2)) = 1) Then
-                        GakeM = 2
+                        BranchStrength = 2
                         Junkai_Yomi = i
                     End If
                 End If
@@ -958,28 +958,28 @@ Partial Module Module4
         ' stands.
         If HM(2) + HM(5) + HM(8) + HM(11) = 3 Then
             Junkai_Yomi = 3
-            GakeM = 1
+            BranchStrength = 1
         ElseIf (HM(4) > 0 And HM(11) > 0 And _
            (HM(1) + HM(3) + HM(6) + HM(7) + HM(9) + HM(10) + HM(0) = 0)) Then
             Junkai_Yomi = 3
-            GakeM = 2
+            BranchStrength = 2
         ElseIf (HM(5) > 0 And HM(10) > 0 And _
            (HM(1) + HM(3) + HM(4) + HM(6) + HM(7) + HM(9) + HM(0) = 0)) Then
             Junkai_Yomi = 3
-            GakeM = 2
+            BranchStrength = 2
         End If
 
         If (HM(3) = 1 And HM(7) = 1 And HM(8) = 1) Or _
             (HM(7) = 1 And HM(8) = 1 And HM(11) = 1) Then
             Junkai_Yomi = 2
-            GakeM = 2
+            BranchStrength = 2
         End If
 
         If (HM(1) = 1 And HM(2) = 1 And HM(5) = 1) Then
-            GakeM = 2
+            BranchStrength = 2
             Junkai_Yomi = 5
         ElseIf (HM(1) = 1 And HM(2) = 1 And HM(9) = 1) Then
-            GakeM = 2
+            BranchStrength = 2
             Junkai_Yomi = 5
         End If
 
@@ -988,17 +988,17 @@ Partial Module Module4
         ' 1–5 gives 540–544.
         If HMKO = Junkai_Yomi And HMKON = 0 Then
             Plus(539, "干支時旺格")
-            PlusSub(LifeOK_hm, GakeM)
+            PlusSub(StemStrength, BranchStrength)
             HMKON = Junkai_Yomi
-            HMKUN = GakeM
+            HMKUN = BranchStrength
 
 
         ElseIf Junkai_Yomi > 0 And HMKON = 0 Then
             Plus(Junkai_Yomi + 539, Gogyo(Junkai_Yomi) & "性地支一気格")
-            PlusSub(LifeOK_hm, GakeM)
+            PlusSub(StemStrength, BranchStrength)
 
             HMKON = Junkai_Yomi
-            HMKUN = GakeM
+            HMKUN = BranchStrength
         End If
 
 
@@ -1068,14 +1068,14 @@ Partial Module Module4
                         Plus(550, "井蘭斜格")
                     End If
                 End If
-                PlusSub(LifeOK_hm, GakeM)
+                PlusSub(StemStrength, BranchStrength)
             End If
         End If
 
         If ko(1) = 7 Then
 
-            LifeOK_hm = 1
-            GakeM = 0
+            StemStrength = 1
+            BranchStrength = 0
 
             If kp(1) = 9 Then
                 If (HM2(1) = 1 And HM2(3) = 1) Or _
@@ -1108,8 +1108,8 @@ Partial Module Module4
 
         End If
 
-        LifeOK_hm = 1
-        GakeM = 1
+        StemStrength = 1
+        BranchStrength = 1
 
         HMKO2 = HMKO
 
